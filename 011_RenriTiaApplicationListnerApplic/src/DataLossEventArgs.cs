@@ -1,0 +1,6 @@
+using RenriTia.Core.Exceptions;
+
+namespace RenriTia.Application.ListnerApplication
+{
+	public delegate void DataLossEventHandler(TagQueue bufObj, DataLossEventArgs e);
+}
