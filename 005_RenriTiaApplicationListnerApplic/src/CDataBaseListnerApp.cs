@@ -229,7 +229,7 @@ namespace RenriTia.Application.ListnerApplication
             {
                 // Close is only called when the connection is not already closed; any error here,
                 // including no connection having been created, is ignored so Stop always returns.
-                if (m_SqlConnection.State != ConnectionState.Closed)
+                if (m_SqlConnection.State != System.Data.ConnectionState.Closed)
                     m_SqlConnection.Close();
             }
             catch(Exception)
@@ -278,7 +278,7 @@ namespace RenriTia.Application.ListnerApplication
                 // Inserts need the connection opened by Start; if it is closed or was never
                 // opened, the row fails and the caller only logs it.
                 if (m_SqlConnection == null ||
-                    m_SqlConnection.State != ConnectionState.Open) 
+                    m_SqlConnection.State != System.Data.ConnectionState.Open) 
                     throw new GenericAppException("[CDataBaseListnerApp::InsertFilterEvtData] Null SqlConnection found.");
 
                 sqCommand.CommandType = CommandType.Text;

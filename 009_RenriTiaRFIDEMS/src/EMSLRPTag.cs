@@ -1,6 +1,5 @@
 namespace RenriTia.RFID.EMS {
 	using System;
-	using RenriTia.RFID.Util;
 
 	[Serializable]
 	public class EMSLRPTag : EMSTag {

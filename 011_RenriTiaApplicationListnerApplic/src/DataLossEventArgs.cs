@@ -1,4 +1,3 @@
-using RenriTia.Core.Exceptions;
 
 namespace RenriTia.Application.ListnerApplication
 {
