@@ -17,15 +17,19 @@ if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:97
 fi
 
-# The stand-ins, over a copy of the tag field that the tests may edit (RFID_FIELD names it).
+# The stand-ins, over a copy of the tag field that the tests may edit (RFID_FIELD names it) and a
+# fresh MariaDB data folder.
 mkdir -p .run
+rm -rf .run/test-mariadb
 cp stubs/RFIDServer/field.xml .run/field.xml
 export RFID_FIELD=$PWD/.run/field.xml
-stubs/start-standins.sh "$RFID_FIELD" > .run/standins.log 2>&1 &
+stubs/start-standins.sh "$RFID_FIELD" .run/test-mariadb > .run/standins.log 2>&1 &
 started+=($!)
-for i in $(seq 1 60); do
-  (exec 3<>/dev/tcp/127.0.0.1/18085) 2>/dev/null && break
-  sleep 1
+for port in 18085 11433; do
+  for i in $(seq 1 120); do
+    (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null && break
+    sleep 1
+  done
 done
 
 # The test projects share the stand-ins' state, so they run one after another.

@@ -443,7 +443,7 @@ namespace RenriTia.Application.ListnerApplication
 				m_LogReport.WriteLine("###########################################################################################");
 				m_LogReport.WriteLine("*** -> DataLoss Found : ReadTime from Buffer is less then Write in Buffer.");
 				m_LogReport.WriteLine("DateTime= " + CurrentDateTime());
-				m_LogReport.WriteLine(m_strData);
+				m_LogReport.WriteLine(output);
 				m_LogReport.WriteLine("###########################################################################################");
 			}
 		}

@@ -159,10 +159,10 @@ namespace RenriTia.Application.ListnerApplication
 				if (overWriteFlag != Status.OverWrite)
 					logTagLastTime = false;
 
-				foreach(DictionaryEntry ce in CIHash)
+				foreach(object conID in new ArrayList(CIHash.Keys))
 				{
-					ConnectionInfo clientConnectionInfo = (ConnectionInfo)ce.Value;
-					if (overWriteFlag == Status.OverWrite)
+					ConnectionInfo clientConnectionInfo = (ConnectionInfo)CIHash[conID];
+					if (clientConnectionInfo.isOverWritten)
 					{
 						TAGWrapper overWrittenTag = (TAGWrapper)tagArray[writeIndex];
 						string dataLossEventID = CreateDataLossEventId(); 
@@ -170,12 +170,15 @@ namespace RenriTia.Application.ListnerApplication
 					
 						if (OnDataLoss != null)
 							OnDataLoss(this,e);
+						clientConnectionInfo.readIndex = (writeIndex + 1) % capacity;
 					}
-					
-					if ((size != 0) && (writeIndex == clientConnectionInfo.readIndex))
+					else if ((writeIndex + 1) % capacity == clientConnectionInfo.readIndex)
 						clientConnectionInfo.isOverWritten = true;
+					CIHash[conID] = clientConnectionInfo;
 				}
 				tagArray[writeIndex++] = tag;
+				if (writeIndex == capacity)
+					writeIndex = 0;
 				
 				size++;
 				if (size > capacity)
@@ -211,7 +214,7 @@ namespace RenriTia.Application.ListnerApplication
 
 				for (int i = 0; i < noOfTags; i++)
 				{
-					TAGWrapper t = GetTag(out status, cInfo.readIndex, timeout);
+					TAGWrapper t = (i == 0 && cInfo.isOverWritten) ? tagArray[cInfo.readIndex] : GetTag(out status, cInfo.readIndex, timeout);
 					if (status != Status.Success) 
 					{
 						break;
