@@ -247,7 +247,7 @@ Public Class CarrierAddress
 
 
         DataAccessHelper.PrepareCommand(conn, cmd, _
-                                        SQLHelper.SQLGetCarrierAddress, Nothing)
+                                        SQLHelper.SQLGetCarrierAddress)
 
         da.SelectCommand = cmd
 

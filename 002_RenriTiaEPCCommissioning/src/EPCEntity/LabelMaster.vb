@@ -231,7 +231,7 @@ Namespace EPCEntity
         sqlConn = DataAccessHelper.ConnectDB()
 
         'prepare sqlCommand by calling prepareCommand method
-        DataAccessHelper.PrepareCommand(sqlConn, sqlCmd, SQLHelper.SQLGetLabel, Nothing)
+        DataAccessHelper.PrepareCommand(sqlConn, sqlCmd, SQLHelper.SQLGetLabel)
 
 
         da.SelectCommand = sqlCmd

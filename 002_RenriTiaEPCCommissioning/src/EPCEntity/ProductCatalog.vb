@@ -222,7 +222,7 @@ Namespace EPCEntity
         sqlConn = DataAccessHelper.ConnectDB()
 
         'prepare sqlCommand by calling prepareCommand method
-        DataAccessHelper.PrepareCommand(sqlConn, sqlCmd, SQLHelper.SQLGetProductCatalog, Nothing)
+        DataAccessHelper.PrepareCommand(sqlConn, sqlCmd, SQLHelper.SQLGetProductCatalog)
 
 
         da.SelectCommand = sqlCmd

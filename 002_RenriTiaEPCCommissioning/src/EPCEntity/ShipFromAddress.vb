@@ -280,7 +280,7 @@ Namespace EPCEntity
             Dim dbConnection As SqlConnection = DataAccessHelper.ConnectDB()
 
             ' Prepare command
-            DataAccessHelper.PrepareCommand(dbConnection, SQLSelectCmd, SQLHelper.SQLGetShipFromAddress(), Nothing)
+            DataAccessHelper.PrepareCommand(dbConnection, SQLSelectCmd, SQLHelper.SQLGetShipFromAddress())
             SQLAdapter.SelectCommand = SQLSelectCmd
 
             ' Fill data based on SELECT command

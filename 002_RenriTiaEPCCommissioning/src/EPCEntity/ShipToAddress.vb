@@ -262,7 +262,7 @@ Namespace EPCEntity
             Dim dbConnection As SqlConnection = DataAccessHelper.ConnectDB()
 
             ' Prepare command
-            DataAccessHelper.PrepareCommand(dbConnection, SQLSelectCmd, SQLHelper.SQLGetShipToAddress(), Nothing)
+            DataAccessHelper.PrepareCommand(dbConnection, SQLSelectCmd, SQLHelper.SQLGetShipToAddress())
             SQLAdapter.SelectCommand = SQLSelectCmd
 
             ' Fill data based on SELECT command

@@ -489,7 +489,7 @@ Namespace DataAccess
             Dim sqlConn As New SqlConnection(DataAccessHelper.ConnectionString)
 
             cmd = New SqlCommand
-            DataAccessHelper.PrepareCommand(sqlConn, cmd, SQLHelper.SQLGetAllDrug, Nothing)
+            DataAccessHelper.PrepareCommand(sqlConn, cmd, SQLHelper.SQLGetAllDrug)
             sqlDA = New SqlDataAdapter
             sqlDA.SelectCommand = cmd
             sqlDA.Fill(dsOrder, "DrugMaster")
@@ -498,21 +498,21 @@ Namespace DataAccess
             cmd.Parameters.Clear()
 
             'Fill Patient
-            DataAccessHelper.PrepareCommand(sqlConn, cmd, SQLHelper.SQLGetAllPatient, Nothing)
+            DataAccessHelper.PrepareCommand(sqlConn, cmd, SQLHelper.SQLGetAllPatient)
             sqlDA = New SqlDataAdapter
             sqlDA.SelectCommand = cmd
             sqlDA.Fill(dsOrder, "PatientMaster")
             sqlDA = Nothing
 
             'Fill Order Master
-            DataAccessHelper.PrepareCommand(sqlConn, cmd, SQLHelper.SQLGetAllOrderMaster, Nothing)
+            DataAccessHelper.PrepareCommand(sqlConn, cmd, SQLHelper.SQLGetAllOrderMaster)
             sqlDA = New SqlDataAdapter
             sqlDA.SelectCommand = cmd
             sqlDA.Fill(dsOrder, "OrderMaster")
             sqlDA = Nothing
 
             'Fill Order Detail
-            DataAccessHelper.PrepareCommand(sqlConn, cmd, SQLHelper.SQLGetAllOrderDetail, Nothing)
+            DataAccessHelper.PrepareCommand(sqlConn, cmd, SQLHelper.SQLGetAllOrderDetail)
             sqlDA = New SqlDataAdapter
             sqlDA.SelectCommand = cmd
             sqlDA.Fill(dsOrder, "OrderDetail")

@@ -63,7 +63,7 @@ Namespace DataAccess
             Dim sqlDA As SqlDataAdapter = New SqlDataAdapter
             Dim sqlCMD As SqlCommand = New SqlCommand
             Dim sqlConn As SqlConnection = New SqlConnection(CType(DataAccessHelper.ConnectionString, String))
-            DataAccessHelper.PrepareCommand(sqlConn, sqlCMD, DataAccess.SQLHelper.SQLGetAllPatient, Nothing)
+            DataAccessHelper.PrepareCommand(sqlConn, sqlCMD, DataAccess.SQLHelper.SQLGetAllPatient)
             sqlDA.SelectCommand = sqlCMD
             sqlDA.Fill(ds, "PatientMaster")
             sqlDA.Dispose()

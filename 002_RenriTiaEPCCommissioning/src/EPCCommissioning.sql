@@ -1,0 +1,82 @@
+-- 002's database (MariaDB dialect): the address book, the trade items, the label masters and the
+-- label items stored as labels are printed. Sizes follow the parameters of the entities.
+CREATE DATABASE IF NOT EXISTS EPCCommissioning;
+USE EPCCommissioning;
+
+CREATE TABLE IF NOT EXISTS ShipToAddress (
+  Ship_To_Id BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(30) NOT NULL,
+  Address1 VARCHAR(30) NOT NULL,
+  Address2 VARCHAR(30) NULL,
+  City VARCHAR(30) NOT NULL,
+  State VARCHAR(30) NOT NULL,
+  Zip VARCHAR(10) NOT NULL,
+  Phone1 VARCHAR(10) NOT NULL,
+  Phone2 VARCHAR(10) NULL,
+  GlobalLocNo VARCHAR(12) NOT NULL,
+  DandBNo VARCHAR(12) NULL
+);
+
+CREATE TABLE IF NOT EXISTS ShipFromAddress (
+  Ship_From_Id BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(30) NOT NULL,
+  Address1 VARCHAR(30) NOT NULL,
+  Address2 VARCHAR(30) NULL,
+  City VARCHAR(30) NOT NULL,
+  State VARCHAR(30) NOT NULL,
+  Zip VARCHAR(10) NOT NULL,
+  Phone1 VARCHAR(10) NOT NULL,
+  Phone2 VARCHAR(10) NULL,
+  GlobalLocNo VARCHAR(12) NOT NULL,
+  DandBNo VARCHAR(12) NULL,
+  ManufacturerNo VARCHAR(20) NOT NULL
+);
+
+CREATE TABLE IF NOT EXISTS CarrierAddress (
+  Carrier_Address_Id BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(20) NOT NULL,
+  Address1 VARCHAR(20) NOT NULL,
+  Address2 VARCHAR(20) NULL,
+  City VARCHAR(20) NOT NULL,
+  State VARCHAR(20) NOT NULL,
+  Zip VARCHAR(20) NOT NULL,
+  Phone1 VARCHAR(20) NOT NULL,
+  Phone2 VARCHAR(20) NULL,
+  SCAC VARCHAR(20) NOT NULL
+);
+
+CREATE TABLE IF NOT EXISTS Product_Catalog (
+  Product_Catalog_Id BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(20) NOT NULL,
+  `Desc` VARCHAR(20) NOT NULL,
+  UPC_Code VARCHAR(20) NOT NULL,
+  UnitOfMeasure VARCHAR(20) NOT NULL,
+  Quantity BIGINT NOT NULL,
+  MfrItmNo VARCHAR(20) NOT NULL,
+  ShipInstr VARCHAR(20) NOT NULL
+);
+
+CREATE TABLE IF NOT EXISTS Label_master (
+  Label_Master_Id BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Name VARCHAR(30) NOT NULL,
+  ShipToAdd BIGINT NOT NULL,
+  ShipFromAdd BIGINT NOT NULL,
+  Carrier BIGINT NOT NULL,
+  UCC_Cd VARCHAR(20) NOT NULL
+);
+
+-- Created_On is filled by the database when a label item is stored (the commissioning log).
+CREATE TABLE IF NOT EXISTS Label_Item (
+  Label_Item_Id BIGINT AUTO_INCREMENT PRIMARY KEY,
+  Label_Master_Id BIGINT NOT NULL,
+  Product_Catalog_Id BIGINT NOT NULL,
+  PO VARCHAR(20) NOT NULL,
+  BOL VARCHAR(20) NULL,
+  TrackNo VARCHAR(20) NULL,
+  Weight FLOAT NOT NULL,
+  Size VARCHAR(20) NOT NULL,
+  Shipping_Type VARCHAR(20) NOT NULL,
+  SSCC VARCHAR(20) NULL,
+  GTIN VARCHAR(20) NULL,
+  Created_On DATETIME NOT NULL DEFAULT CURRENT_TIMESTAMP
+);

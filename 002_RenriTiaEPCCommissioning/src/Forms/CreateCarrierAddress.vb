@@ -1,0 +1,53 @@
+Option Strict Off
+Option Explicit On
+
+Namespace Forms
+Partial Public Class CreateCarrierAddress
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+    ''' <summary>
+    ''' Address 2 and Phone 2 are optional, as the entity stores them blank as NULL; every other
+    ''' field is mandatory.
+    ''' </summary>
+    Protected Function ValidateData() As Boolean
+        Return Not (txtName.Text.Trim = String.Empty Or txtAddress1.Text.Trim = String.Empty Or _
+            txtCity.Text.Trim = String.Empty Or txtState.Text.Trim = String.Empty Or _
+            txtZip.Text.Trim = String.Empty Or txtPhone1.Text.Trim = String.Empty Or _
+            txtSCAC.Text.Trim = String.Empty)
+    End Function
+
+    Protected Sub SetEntityValues(ByVal carrier As EPCEntity.CarrierAddress)
+        With carrier
+            .Name = txtName.Text.Trim
+            .Address1 = txtAddress1.Text.Trim
+            .Address2 = txtAddress2.Text.Trim
+            .City = txtCity.Text.Trim
+            .State = txtState.Text.Trim
+            .ZipCode = txtZip.Text.Trim
+            .Phone1 = txtPhone1.Text.Trim
+            .Phone2 = txtPhone2.Text.Trim
+            .SCAC = txtSCAC.Text.Trim
+        End With
+    End Sub
+
+    Private Sub cmdSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSubmit.Click
+        If ValidateData() = True Then
+            Dim carrier As New EPCEntity.CarrierAddress
+            SetEntityValues(carrier)
+            carrier.Create()
+            MsgBox("New Carrier Address added successfully")
+            Me.Dispose()
+        Else
+            MsgBox("One or more mandatory fields does't contain data")
+        End If
+    End Sub
+
+    Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+        Me.Dispose()
+    End Sub
+
+End Class
+End Namespace
