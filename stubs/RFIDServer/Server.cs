@@ -157,7 +157,15 @@ namespace RFIDServer
 		/// </summary>
 		public static bool SameHandler(Delegate a, Delegate b)
 		{
-			return a.Equals(b) || (a.Method == b.Method && a.Target != null && a.Target.Equals(b.Target));
+			try
+			{
+				return a.Equals(b) || (a.Method == b.Method && a.Target != null && a.Target.Equals(b.Target));
+			}
+			catch (Exception)
+			{
+				// The client behind one of them is gone.
+				return false;
+			}
 		}
 
 		public static string Display(string caption, Hashtable paramHash)
