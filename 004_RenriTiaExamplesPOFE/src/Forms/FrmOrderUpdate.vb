@@ -313,91 +313,27 @@ Public Class FrmOrderUpdate
         dr("PhysicianName") = valPhysicianName
         dr("InsuranceProvider") = valInsurance
 
-        ' Difference between the drug count now entered and the count loaded by SetFormValues.
-        ' Example: loaded with 2 and now 3 gives 1, so rows 1 and 2 are updated and one row is
-        ' added. Loaded with 3 and now 1 gives -2, so row 1 is updated and rows 2 and 3 are marked
-        ' deleted.
-        Dim i As Object = valNumberOfDrugs - valOldNumberOfDrugs
-        Select Case i
-            Case 0
-                'Update rows for detail id =1,2,3
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId1.Text))
-                dr("DrugId") = GetDrugId(valDrugName(0))
-                dr("Quantity") = valQuantity(0)
-
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId2.Text))
-                dr("DrugId") = GetDrugId(valDrugName(1))
-                dr("Quantity") = valQuantity(1)
-
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId3.Text))
-                dr("DrugId") = GetDrugId(valDrugName(2))
-                dr("Quantity") = valQuantity(2)
-
-            Case 1
-                'Update rows for detail id =1,2
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId1.Text))
-                dr("DrugId") = GetDrugId(valDrugName(0))
-                dr("Quantity") = valQuantity(0)
-
-
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId2.Text))
-                dr("DrugId") = GetDrugId(valDrugName(1))
-                dr("Quantity") = valQuantity(1)
-
-                'Add one row for detail id=-3
+        ' Each of the three lines is updated where the order had it and keeps it, deleted where
+        ' it no longer has it, and added where it is new, whatever the old and new counts.
+        Dim detailIds() As Label = {Me.lblOrderDetId1, Me.lblOrderDetId2, Me.lblOrderDetId3}
+        For i As Integer = 0 To 2
+            If i < valOldNumberOfDrugs Then
+                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(detailIds(i).Text))
+                If i < valNumberOfDrugs Then
+                    dr("DrugId") = GetDrugId(valDrugName(i))
+                    dr("Quantity") = valQuantity(i)
+                Else
+                    dr.Delete()
+                End If
+            ElseIf i < valNumberOfDrugs Then
                 dr = ds.Tables("OrderDetail").NewRow()
-                ' New detail rows get negative DetailId values, as in Create. They take OrderId
-                ' from the shown order because that order row already exists.
-                dr("DetailId") = -3
+                dr("DetailId") = -(i + 1)
                 dr("OrderId") = Convert.ToInt64(Me.lblOrderId.Text)
-                dr("DrugId") = GetDrugId(valDrugName(2))
-                dr("Quantity") = valQuantity(2)
+                dr("DrugId") = GetDrugId(valDrugName(i))
+                dr("Quantity") = valQuantity(i)
                 ds.Tables("OrderDetail").Rows.Add(dr)
-
-            Case 2
-                'Update rows for detail id =1
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId1.Text))
-                dr("DrugId") = GetDrugId(valDrugName(0))
-                dr("Quantity") = valQuantity(0)
-                'Add two rows for detail id=-2,-3
-                dr = ds.Tables("OrderDetail").NewRow()
-                dr("DetailId") = -2
-                dr("OrderId") = Convert.ToInt64(Me.lblOrderId.Text)
-                dr("DrugId") = GetDrugId(valDrugName(1))
-                dr("Quantity") = valQuantity(1)
-                ds.Tables("OrderDetail").Rows.Add(dr)
-
-                dr = ds.Tables("OrderDetail").NewRow()
-                dr("DetailId") = -3
-                dr("OrderId") = Convert.ToInt64(Me.lblOrderId.Text)
-                dr("DrugId") = GetDrugId(valDrugName(2))
-                dr("Quantity") = valQuantity(2)
-                ds.Tables("OrderDetail").Rows.Add(dr)
-            Case -1
-                'Update rows for detail id =1,2
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId1.Text))
-                dr("DrugId") = GetDrugId(valDrugName(0))
-                dr("Quantity") = valQuantity(0)
-
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId2.Text))
-                dr("DrugId") = GetDrugId(valDrugName(1))
-                dr("Quantity") = valQuantity(1)
-                'Delete  row for detail id=3
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId3.Text))
-                ' Delete only marks the row; OrderDA.Modify receives it in the Deleted state
-                ' inside ds.
-                dr.Delete()
-            Case -2
-                'Update rows for detail id =1
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId1.Text))
-                dr("DrugId") = GetDrugId(valDrugName(0))
-                dr("Quantity") = valQuantity(0)
-                'Delete  row for detail id=2,3
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId2.Text))
-                dr.Delete()
-                dr = ds.Tables("OrderDetail").Rows.Find(Convert.ToInt64(Me.lblOrderDetId3.Text))
-                dr.Delete()
-        End Select
+            End If
+        Next
         Dim od As New OrderDA()
         If od.Modify(ds) Then
             MsgBox("Order Modifed")
@@ -540,6 +476,8 @@ Public Class FrmOrderUpdate
         ' Reloading the drug items must come first. The drug combos are DropDownList, so setting
         ' Text only takes effect for a name already in the list.
         InitializeDrugCombo()
+        ' With no order selected only the drug lists are refreshed.
+        If Not lblOrderId.Visible Then Return
         curRow = ds.Tables("OrderMaster").Rows.Find(Convert.ToInt64(lblOrderId.Text))
         txtPatientId.Text = Convert.ToInt64(curRow("PatientId"))
         ' Get Patient Details from Patient Master
