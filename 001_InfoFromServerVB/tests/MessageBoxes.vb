@@ -1,8 +1,8 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Answers the program's message boxes while a test runs: each box that opens is closed and its
-''' text kept, so that a test can read what the user would have been told.
+''' Answers the program's message boxes while a test runs: each box that opens is answered OK and
+''' its text kept, so that a test can read what the user would have been told.
 ''' </summary>
 Public Class MessageBoxes
     Implements IDisposable
@@ -23,7 +23,7 @@ Public Class MessageBoxes
     Private Sub CloseBoxes(sender As Object, e As EventArgs) Handles timer.Tick
         For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
             Texts.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
-            box.Close()
+            box.DialogResult = DialogResult.OK
         Next
     End Sub
 

@@ -3,6 +3,7 @@
 using System;
 using System.Collections;
 using System.IO;
+using System.Threading;
 
 namespace RenriTia.RFID
 {
@@ -126,7 +127,10 @@ namespace RenriTia.RFID
 		string DisplayCmdParameters(string readerId, string caption, Hashtable paramHash);
 	}
 
-	/// <summary>The reader library's bounded queue, safe between one filling and one emptying thread.</summary>
+	/// <summary>
+	/// The reader library's bounded queue, safe between the thread that fills it and the one that
+	/// empties it: Dequeue waits for an item.
+	/// </summary>
 	public static class RFIDReader
 	{
 		public class Queue
@@ -150,15 +154,17 @@ namespace RenriTia.RFID
 					if (items.Count >= capacity)
 						throw new InvalidOperationException("Queue is full.");
 					items.Enqueue(item);
+					Monitor.Pulse(items);
 				}
 			}
 
-			public bool Dequeue(out object item)
+			public void Dequeue(out object item)
 			{
 				lock (items)
 				{
-					item = items.Count > 0 ? items.Dequeue() : null;
-					return item != null;
+					while (items.Count == 0)
+						Monitor.Wait(items);
+					item = items.Dequeue();
 				}
 			}
 		}

@@ -80,8 +80,8 @@ Partial Public Class CreateTradeItem
     Private Sub txtQuantity_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtQuantity.Validating
         ' No check runs while focus is on Cancel, so an invalid quantity never blocks leaving the
         ' form.
-        If Me.ActiveControl.Name = cmdCancel.Name Or _
-           Me.ActiveControl.Name = "txtQuantity" Then
+        If Me.ActiveControl Is Nothing OrElse (Me.ActiveControl.Name = cmdCancel.Name Or _
+           Me.ActiveControl.Name = "txtQuantity") Then
         Else
             Dim strErrorMessage As String = "Quantiy should be of positive numeric value"
             Try

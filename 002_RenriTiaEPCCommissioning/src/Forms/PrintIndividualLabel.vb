@@ -44,7 +44,7 @@ Public Class PrintIndividualLabel
     Private Sub txtWeight_Validating(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtWeight.Validating
         ' No check while focus goes to Close or stays in the weight box, so the user can always
         ' leave.
-        If (Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = "txtWeight" Then
+        If Me.ActiveControl Is Nothing OrElse ((Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = "txtWeight") Then
             Exit Sub
         End If
         Dim errorMsg As String = "Invalid Value"

@@ -367,7 +367,7 @@ Public Class FrmDrugCatalogUpdate
 
         ' Validating runs after focus has moved, so a move to Exit or Clear skips the check and
         ' those buttons still work with bad input.
-        If Me.ActiveControl.Name = cmdExit.Name Or Me.ActiveControl.Name = cmdClear.Name Then
+        If Me.ActiveControl Is Nothing OrElse (Me.ActiveControl.Name = cmdExit.Name Or Me.ActiveControl.Name = cmdClear.Name) Then
             Exit Sub
         End If
 
@@ -405,7 +405,7 @@ Public Class FrmDrugCatalogUpdate
     Private Sub txtExpDateDay_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtExpDateDay.Validating
         Dim errMsg As String
 
-        If Me.ActiveControl.Name = cmdExit.Name Or Me.ActiveControl.Name = cmdClear.Name Then
+        If Me.ActiveControl Is Nothing OrElse (Me.ActiveControl.Name = cmdExit.Name Or Me.ActiveControl.Name = cmdClear.Name) Then
             Exit Sub
         End If
 

@@ -142,7 +142,7 @@ Public Class FrmOrderUpdate
     Private Sub txtNoOfDrugs_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtNoOfDrugs.Validating
         ' Validation is skipped when Exit or Clear is the active control, so an invalid entry does
         ' not block those buttons.
-        If (Me.ActiveControl.Name = Me.cmdExit.Name) Or (Me.ActiveControl.Name = Me.cmdClear.Name) Then
+        If Me.ActiveControl Is Nothing OrElse ((Me.ActiveControl.Name = Me.cmdExit.Name) Or (Me.ActiveControl.Name = Me.cmdClear.Name)) Then
             Return
         End If
         Dim msg As String = "Invalid Number of Drugs"
@@ -567,7 +567,7 @@ Public Class FrmOrderUpdate
     End Sub
 
     Private Sub txtPatientId_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtPatientId.Validating
-        If (Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = Me.cmdClear.Name Then
+        If Me.ActiveControl Is Nothing OrElse ((Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = Me.cmdClear.Name) Then
             Return
         End If
         Dim msg As String = "Invalid Patient Id"
@@ -595,7 +595,7 @@ Public Class FrmOrderUpdate
 
 
     Private Sub txtQty1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtQty1.Validating
-        If (Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = Me.cmdClear.Name Then
+        If Me.ActiveControl Is Nothing OrElse ((Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = Me.cmdClear.Name) Then
             Return
         End If
         Dim msg As String = "Invalid Quantity"
@@ -623,7 +623,7 @@ Public Class FrmOrderUpdate
 
 
     Private Sub txtQty2_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtQty2.Validating
-        If (Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = Me.cmdClear.Name Then
+        If Me.ActiveControl Is Nothing OrElse ((Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = Me.cmdClear.Name) Then
             Return
         End If
         Dim msg As String = "Invalid Quantity"
@@ -649,7 +649,7 @@ Public Class FrmOrderUpdate
 
 
     Private Sub txtQty3_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtQty3.Validating
-        If (Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = Me.cmdClear.Name Then
+        If Me.ActiveControl Is Nothing OrElse ((Me.ActiveControl.Name = Me.cmdExit.Name) Or Me.ActiveControl.Name = Me.cmdClear.Name) Then
             Return
         End If
         Dim msg As String = "Invalid Quantity"

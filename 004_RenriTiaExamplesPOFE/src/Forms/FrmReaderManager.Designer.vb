@@ -332,7 +332,7 @@ Namespace Forms
         Me.gbxReader4.Size = New System.Drawing.Size(392, 208)
         Me.gbxReader4.TabIndex = 13
         Me.gbxReader4.TabStop = False
-        Me.gbxReader4.Text = "Reader 3 Details   Status = "
+        Me.gbxReader4.Text = "Reader 4 Details   Status = "
         '
         'Label6
         '

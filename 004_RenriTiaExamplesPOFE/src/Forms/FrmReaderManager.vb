@@ -242,11 +242,13 @@ Public Class FrmReaderManager
             lblR1CurrentDet.Text = ""
             reader1ID = RFIDReaderOperations.GetCurrentReader(ReaderJobs.Reader1ID)
             reader2ID = RFIDReaderOperations.GetCurrentReader(ReaderJobs.Reader2ID)
+            reader3ID = RFIDReaderOperations.GetCurrentReader(ReaderJobs.Reader3ID)
             reader4ID = RFIDReaderOperations.GetCurrentReader(ReaderJobs.Reader4ID)
 
             BuildListView(lvwQueue)
             BuildListView(lvwReader1)
             BuildListView(lvwReader2)
+            BuildListView(lvwReader3)
             BuildListView(lvwReader4)
             AddToListView(lvwQueue, "Q")
             AddToListView(lvwReader1, "B")
@@ -255,15 +257,18 @@ Public Class FrmReaderManager
 
             lblR1CurrentDet.Text = ReaderStatus(reader1ID)
             lblR2CurrentDet.Text = ReaderStatus(reader2ID)
+            lblR3CurrentDet.Text = ReaderStatus(reader3ID)
             lblR4CurrentDet.Text = ReaderStatus(reader4ID)
             ' The group box caption ends in "Status = ", so the reader status is appended to it.
             gbxReader2.Text = gbxReader2.Text + ReaderStatus(reader2ID)
+            gbxReader3.Text = gbxReader3.Text + ReaderStatus(reader3ID)
             gbxReader4.Text = gbxReader4.Text + ReaderStatus(reader4ID)
             ' Handlers are attached only after the lists are built and filled with the current
             ' rows.
             AddHandler ReaderJobs.addQDataEventHandler, AddressOf AddQueueData
             AddHandler ReaderJobs.displayR1ReadItem, AddressOf DisplayReader1ReadData
             AddHandler ReaderJobs.jobR2EventHandler, AddressOf OperationReader2
+            AddHandler ReaderJobs.jobR3EventHandler, AddressOf OperationReader3
             AddHandler ReaderJobs.jobFReaderEH, AddressOf FinalReaderEvent
             AddHandler ReaderJobs.removeQDataEventHandler, AddressOf RemoveQueueData
 
@@ -307,6 +312,7 @@ Public Class FrmReaderManager
         lvwReader4.Items.Clear()
         lblR1CurrentDet.Text = ReaderStatus(reader1ID)
         lblR2CurrentDet.Text = ReaderStatus(reader2ID)
+        lblR3CurrentDet.Text = ReaderStatus(reader3ID)
         lblR4CurrentDet.Text = ReaderStatus(reader4ID)
         Dim fromQueue As Object
         ' A For loop's upper bound is read once, so this dequeues exactly as many items as the

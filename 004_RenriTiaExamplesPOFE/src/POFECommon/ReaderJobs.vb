@@ -93,6 +93,8 @@ Namespace POFECommon
 				Dim hashParam As Hashtable = New RFIDReaderOperations().ReadContinuousFromTag(readerId1, Nothing)
 				RFIDReaderOperations.RegisterReaderEvents(readerId2)
 				Dim hashParam2 As Hashtable = New RFIDReaderOperations().ReadContinuousFromTag(readerId2, Nothing)
+				RFIDReaderOperations.RegisterReaderEvents(readerId3)
+				Dim hashParam3 As Hashtable = New RFIDReaderOperations().ReadContinuousFromTag(readerId3, Nothing)
 				RFIDReaderOperations.RegisterReaderEvents(readerId4)
 				Dim hashParam4 As Hashtable = New RFIDReaderOperations().ReadContinuousFromTag(readerId4, Nothing)
 				AddHandler RFIDReaderOperations.lEventHandler, AddressOf SenseNewTag
@@ -105,6 +107,9 @@ Namespace POFECommon
 				End If
 				If r2Thread IsNot Nothing AndAlso Not r2Thread.ThreadState = ThreadState.Stopped Then
 					StopR2Thread()
+				End If
+				If r3Thread IsNot Nothing AndAlso Not r3Thread.ThreadState = ThreadState.Stopped Then
+					StopR3Thread()
 				End If
 				If r4Thread IsNot Nothing AndAlso Not r4Thread.ThreadState = ThreadState.Stopped Then
 					StopR4Thread()
@@ -239,12 +244,14 @@ Namespace POFECommon
 		Private Sub StartReaderThreads()
 			StartR1Thread()
 			StartR2Thread()
+			StartR3Thread()
 			StartR4Thread()
 		End Sub
 
 		Private Sub StopReaderThreads()
 			StopR1Thread()
 			StopR2Thread()
+			StopR3Thread()
 			StopR4Thread()
 		End Sub
 

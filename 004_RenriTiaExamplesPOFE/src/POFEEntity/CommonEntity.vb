@@ -180,7 +180,7 @@ Namespace POFEEntity
                 Columns.Add(ORDERID_FIELD, Type.GetType("System.Int64"))
                 Columns.Add(DRUGID_FIELD, Type.GetType("System.Int64"))
                 Columns.Add(QUANTITY_FIELD, Type.GetType("System.Single"))
-                Columns.Add(STATUS_FIELD, Type.GetType("System.String"))
+                Columns.Add(STATUS_FIELD, Type.GetType("System.String")).DefaultValue = "A"
                 Dim pk(0) As DataColumn
                 pk(0) = Columns(DETAILID_FIELD)
                 PrimaryKey = pk
