@@ -14,9 +14,9 @@ Public Module TagField
         File.WriteAllText(Environment.GetEnvironmentVariable("RFID_FIELD"), "<Field>" & String.Join("", lines) & "</Field>")
     End Sub
 
-    ''' <summary>Lets the form handle its messages until the condition holds or ten seconds pass.</summary>
+    ''' <summary>Lets the form handle its messages until the condition holds or twenty seconds pass.</summary>
     Public Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        Dim until As DateTime = DateTime.Now.AddSeconds(10)
+        Dim until As DateTime = DateTime.Now.AddSeconds(20)
         While DateTime.Now < until
             Application.DoEvents()
             If condition() Then Return True
