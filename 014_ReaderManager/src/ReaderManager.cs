@@ -506,6 +506,28 @@ namespace ReaderManager
             }
         }
 
+		//executes the command at that index of the reader's command list without waiting for it;
+		//the sent command and the response arrive as reader events
+        public void ExecuteReaderCommand(int commandIndex, string[] parameters)
+        {
+            RFIDCommandCodeInfo rfidCommandCodeInfoObj = mReader.GetRFIDCommandCodeInfo()[commandIndex];
+            Hashtable inParams = GetParamInput(commandIndex, parameters);
+            Hashtable outParams;
+            RFIDReaderExecuteDelegate execute = new RFIDReaderExecuteDelegate(mReader.Execute);
+            ar = execute.BeginInvoke(rfidCommandCodeInfoObj.CmdCode, inParams, out outParams, new AsyncCallback(ExecuteCompleted), execute);
+        }
+
+		//ends the asynchronous execute; a failure has already been reported as a reader event
+        private void ExecuteCompleted(IAsyncResult result)
+        {
+            Hashtable outParams;
+            try
+            {
+                ((RFIDReaderExecuteDelegate)result.AsyncState).EndInvoke(out outParams, result);
+            }
+            catch{}
+        }
+
 		//gets the list of parameters of a command the reader can perform
         public ArrayList GetCommandParameters(int SelectedCommandID)
         {

@@ -7,11 +7,7 @@ namespace ReaderManager
 	using System.Windows.Forms;
 	using System.Data.SqlClient;
 	
-	using KTIEMS.Common;
 	using RenriTia.RFID;
-	using RenriTia.RFID.D2000;
-	using RenriTia.RFID.Alien;
-	using RenriTia.RFID.Impinj;
 
 	/// <summary>
 	/// Window that shows a gateway's sent commands, responses and errors, colour-coded, as GateWay

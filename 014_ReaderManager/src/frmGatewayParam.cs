@@ -6,8 +6,6 @@ namespace ReaderManager
 	using System.Windows.Forms;
 	
 	using System.Xml.Serialization;
-	using KTIEMS.Common;
-	using RenriTia.RFID.Impinj;
 	using RenriTia.RFID;
 
 	/// <summary>

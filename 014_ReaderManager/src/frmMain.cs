@@ -7,7 +7,6 @@ using System.Resources;
 using System.Xml;
 
 using RenriTia.RFID;
-using RenriTia.EMSystems.EMS;
 
 namespace ReaderManager
 {
