@@ -388,11 +388,13 @@ namespace ReaderManager
 					GlobalParam.objHashReaderWindow.Remove(tvwReaders.SelectedNode.Tag);
 					GlobalParam.readerFactory.ShutdownReader(tvwReaders.SelectedNode.Tag.ToString());
 					GlobalParam.readerFactory.DeleteReader(tvwReaders.SelectedNode.Tag.ToString());
-					// The gateway's position among top-level nodes is used as its index into
-					// gwArray, so both must stay in the same order; child nodes are cleared before
+					// The gateway is found in gwArray by its reader id; child nodes are cleared before
 					// the gateway itself is removed.
-					GlobalParam.gwArray[tvwReaders.SelectedNode.Index].DeleteNodes();
-					GlobalParam.gwArray.RemoveGateway(tvwReaders.SelectedNode.Index);
+					int gwIndex = 0;
+					while(GlobalParam.gwArray[gwIndex].ReaderID != tvwReaders.SelectedNode.Tag.ToString())
+						gwIndex++;
+					GlobalParam.gwArray[gwIndex].DeleteNodes();
+					GlobalParam.gwArray.RemoveGateway(gwIndex);
 					GlobalParam.objHashReader.Remove(tvwReaders.SelectedNode.Tag.ToString());
 					tvwReaders.SelectedNode.Remove();
 					tvwReaders.EndUpdate();

@@ -285,7 +285,7 @@ namespace RFIDServer
 			}
 		}
 
-		public void Shutdown()
+		public virtual void Shutdown()
 		{
 			StopContinuousRead();
 			active = false;
@@ -331,11 +331,16 @@ namespace RFIDServer
 
 		protected void Fire(PacketAction action, Hashtable paramHash)
 		{
+			Fire(handlers[action], action, paramHash, readerId);
+		}
+
+		protected void Fire(List<RFIDReaderEventHandler> list, PacketAction action, Hashtable paramHash, string fromReaderId)
+		{
 			RFIDReaderEventArgs args = new RFIDReaderEventArgs();
 			args.Action = action;
 			args.ParamHash = paramHash;
-			args.ReaderId = readerId;
-			Raise(handlers[action], args);
+			args.ReaderId = fromReaderId;
+			Raise(list, args);
 		}
 
 		protected void FireException(Exception ex)
@@ -377,11 +382,13 @@ namespace RFIDServer
 	/// <summary>An EMS reader (232, 422 or 485): BlockRead on top of the common commands.</summary>
 	public class EMSReader : SimReader, IEMSReader
 	{
+		protected readonly List<RFIDReaderEventHandler> customHandlers = new List<RFIDReaderEventHandler>();
+
 		public EMSReader(Server server, string readerId, string vendor, string model, string configFile)
 			: base(server, readerId, vendor, model, configFile) { }
 
-		public void AddCustomReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { AddReaderEventReceivedNextHandler(handler); }
-		public void RemoveCustomReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { RemoveReaderEventReceivedNextHandler(handler); }
+		public void AddCustomReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { Add(customHandlers, handler); }
+		public void RemoveCustomReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { Remove(customHandlers, handler); }
 
 		/// <summary>Reads memory bank 1 (serial number) or 3 (user data) of the tag, up to the length asked.</summary>
 		public void BlockRead(Hashtable inParams, out Hashtable outParams)
@@ -426,11 +433,57 @@ namespace RFIDServer
 			: base(server, readerId, vendor, model, configFile) { }
 	}
 
-	/// <summary>The EMS gateway: no tag field of its own; it reports the 485 nodes behind it.</summary>
+	/// <summary>
+	/// The EMS gateway: no tag field of its own; it reports the 485 nodes behind it, and passes on
+	/// to its custom listeners each tag that comes in front of one of its nodes.
+	/// </summary>
 	public class EMSGatewayReader : EMSReader, IEMSReaderGWY01
 	{
+		private readonly Timer relay;
+		private readonly Dictionary<string, List<string>> seenAtNode = new Dictionary<string, List<string>>();
+
 		public EMSGatewayReader(Server server, string readerId, string vendor, string model, string configFile)
-			: base(server, readerId, vendor, model, configFile) { }
+			: base(server, readerId, vendor, model, configFile)
+		{
+			relay = new Timer(RelayNodeTags, null, server.PollMilliseconds, server.PollMilliseconds);
+		}
+
+		private IEnumerable<SimReader> Nodes
+		{
+			get
+			{
+				foreach (SimReader node in server.Readers)
+					if (node is EMS485Reader && string.Equals(node.ConfigValue("MuxReaderId"), ReaderId, StringComparison.OrdinalIgnoreCase))
+						yield return node;
+			}
+		}
+
+		private void RelayNodeTags(object state)
+		{
+			lock (seenAtNode)
+			{
+				if (customHandlers.Count == 0)
+				{
+					seenAtNode.Clear();
+					return;
+				}
+				foreach (SimReader node in Nodes)
+				{
+					List<string> seen, now = new List<string>();
+					seenAtNode.TryGetValue(node.ReaderId, out seen);
+					foreach (RFIDTag tag in server.Field.TagsAt(node.ReaderId))
+					{
+						now.Add(Field.Hex(tag.TagSN));
+						if (seen != null && seen.Contains(Field.Hex(tag.TagSN)))
+							continue;
+						Hashtable hash = Success(new List<RFIDTag> { tag });
+						hash["CommandEcho"] = "Node " + node.ConfigValue("NodeNo") + " tag read";
+						Fire(customHandlers, PacketAction.ReceivedNext, hash, node.ReaderId);
+					}
+					seenAtNode[node.ReaderId] = now;
+				}
+			}
+		}
 
 		protected override Command[] Commands
 		{
@@ -444,12 +497,17 @@ namespace RFIDServer
 			return outParams;
 		}
 
+		public override void Shutdown()
+		{
+			relay.Dispose();
+			base.Shutdown();
+		}
+
 		public void ReadControllerStatusList(Hashtable inParams, out Hashtable outParams)
 		{
 			List<string> nodes = new List<string>();
-			foreach (SimReader node in server.Readers)
-				if (node is EMS485Reader && string.Equals(node.ConfigValue("MuxReaderId"), ReaderId, StringComparison.OrdinalIgnoreCase))
-					nodes.Add("Node " + node.ConfigValue("NodeNo") + " : " + node.ReaderId + " [" + node.DriverStatus + "]");
+			foreach (SimReader node in Nodes)
+				nodes.Add("Node " + node.ConfigValue("NodeNo") + " : " + node.ReaderId + " [" + node.DriverStatus + "]");
 			outParams = Success(null);
 			outParams["ControllerStatusList"] = nodes.ToArray();
 			outParams["CommandEcho"] = "ReadControllerStatusList";

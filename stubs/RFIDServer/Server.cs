@@ -75,17 +75,21 @@ namespace RFIDServer
 
 		#region IRFIDReaderFactory
 
+		/// <summary>The reader ids in order, so that a gateway comes before the nodes created after it.</summary>
 		public string[] GetReaders()
 		{
-			lock (readers) return new List<string>(readers.Keys).ToArray();
+			List<string> ids;
+			lock (readers) ids = new List<string>(readers.Keys);
+			ids.Sort(StringComparer.OrdinalIgnoreCase);
+			return ids.ToArray();
 		}
 
 		public string[] GetReaders(string readerType)
 		{
 			List<string> ids = new List<string>();
-			foreach (SimReader r in Readers)
-				if (string.Equals(r.Vendor, readerType, StringComparison.OrdinalIgnoreCase))
-					ids.Add(r.ReaderId);
+			foreach (string id in GetReaders())
+				if (string.Equals(Reader(id).Vendor, readerType, StringComparison.OrdinalIgnoreCase))
+					ids.Add(id);
 			return ids.ToArray();
 		}
 
