@@ -25,7 +25,7 @@ cp stubs/RFIDServer/field.xml .run/field.xml
 export RFID_FIELD=$PWD/.run/field.xml
 stubs/start-standins.sh "$RFID_FIELD" .run/test-mariadb > .run/standins.log 2>&1 &
 started+=($!)
-for port in 18085 11433; do
+for port in 18085 7500 11433; do
   for i in $(seq 1 120); do
     (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null && break
     sleep 1

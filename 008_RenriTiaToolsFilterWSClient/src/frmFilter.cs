@@ -468,6 +468,8 @@ namespace RenriTia.Tools.FilterWSClient{
                     if (_tPollData.ThreadState == System.Threading.ThreadState.AbortRequested)
                         break;
 
+                    // The window's controls are written on its own thread; only the poll waits here.
+                    Invoke((MethodInvoker)delegate {
                     RefreshFilterStatus();
 
                     // Remove the data response text if the response length is more than 10000
@@ -497,6 +499,7 @@ namespace RenriTia.Tools.FilterWSClient{
                     // "9:5:3:7".
                     richTbResponse.Text += "DATE [mm/dd/yy] : "+DateTime.Now.Month.ToString()+"/"+DateTime.Now.Day.ToString()+"/"+DateTime.Now.Year.ToString();
                     richTbResponse.Text += "   Time : "+DateTime.Now.Hour.ToString()+":"+DateTime.Now.Minute.ToString()+":"+DateTime.Now.Second.ToString()+":"+DateTime.Now.Millisecond.ToString();
+                    });
 
                     RenriTia.Tools.FilterWSClient.WSFilter.PollTagDataInputParameters inPollTag = new RenriTia.Tools.FilterWSClient.WSFilter.PollTagDataInputParameters();
                     inPollTag.noOfTag   = NO_OF_TAG;
@@ -506,6 +509,7 @@ namespace RenriTia.Tools.FilterWSClient{
                     // A null tags array makes the foreach throw, and the catch below then ends
                     // polling.
                     RenriTia.Tools.FilterWSClient.WSFilter.RFIDWSTag[] tags         = outTags.tags;
+                    Invoke((MethodInvoker)delegate {
  
                     // Reset for each poll. Null entries also advance the counter, so "Tag 3 of 4"
                     // gives the position in the returned array. The "of" figure is the requested
@@ -634,6 +638,7 @@ namespace RenriTia.Tools.FilterWSClient{
 
                     richTbResponse.Text	+= "\r\n";
                     richTbResponse.Text	+= "\r\n";
+                    });
 
                     // The wait between polls is fixed at 7000 ms. The Time(ms) value only goes to
                     // the service as the poll timeout, so a cycle lasts 7 s plus however long

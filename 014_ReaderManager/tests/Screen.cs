@@ -8,14 +8,15 @@ using System.Windows.Forms;
 namespace ReaderManager.Tests
 {
 	/// <summary>
-	/// What the user does while a test runs: the program's message boxes are answered OK (their
-	/// texts kept), and a dialog the test expects is filled in when it opens, modal or not.
+	/// What the user does while a test runs: the program's message boxes are answered (OK unless told,
+	/// their texts kept), and a dialog the test expects is filled in when it opens, modal or not.
 	/// </summary>
 	public sealed class Screen : IDisposable
 	{
 		private readonly System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 50 };
 		private readonly List<KeyValuePair<Type, Action<Form>>> dialogs = new List<KeyValuePair<Type, Action<Form>>>();
 		public readonly List<string> Messages = new List<string>();
+		public DialogResult Answer = DialogResult.OK;
 
 		public Screen()
 		{
@@ -36,7 +37,7 @@ namespace ReaderManager.Tests
 				if (form.GetType().Name == "MessageBoxForm")
 				{
 					Messages.Add((string)form.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form));
-					form.DialogResult = DialogResult.OK;
+					form.DialogResult = Answer;
 					continue;
 				}
 				int i = dialogs.FindIndex(d => d.Key == form.GetType());

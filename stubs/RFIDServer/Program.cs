@@ -1,5 +1,6 @@
 // Stand-in for the RFID middleware server: publishes the reader factory and the filter factory on
-// loopback TCP (.NET Remoting, TypeFilterLevel.Full) until it is stopped.
+// loopback TCP (.NET Remoting, TypeFilterLevel.Full), and the filter and reader web services over
+// HTTP, until it is stopped.
 //   mono RFIDServer.exe [config.xml] [field.xml]
 using System;
 using System.Collections;
@@ -37,6 +38,11 @@ namespace RFIDServer
 			RemotingServices.Marshal(server.Filters, root.GetAttribute("filterFactoryUri"), typeof(RenriTia.RFID.IRFIDFilterFactory));
 			Console.WriteLine("RFID server stand-in on tcp://localhost:" + root.GetAttribute("port") + "/"
 				+ root.GetAttribute("readerFactoryUri") + " and /" + root.GetAttribute("filterFactoryUri"));
+			SoapHost web = new SoapHost(Convert.ToInt32(root.GetAttribute("webServicePort")));
+			web.Add("/RFIDFilterService", typeof(RenriTia.Tools.FilterWSClient.WSFilter.RFIDFilterServiceService), new FilterService(server));
+			web.Add("/RFIDReaderService", typeof(RenriTia.Tools.WebServiceClient.localhost.RFIDReaderServiceService), new ReaderService(server));
+			web.Start();
+			Console.WriteLine("Web services on http://localhost:" + root.GetAttribute("webServicePort") + "/RFIDFilterService and /RFIDReaderService");
 			Console.WriteLine("Tag field: " + fieldPath);
 			Thread.Sleep(Timeout.Infinite);
 		}

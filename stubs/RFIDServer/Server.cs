@@ -215,8 +215,11 @@ namespace RFIDServer
 		public FilterFactory(Server server, XmlNodeList config)
 		{
 			foreach (XmlElement e in config)
+			{
 				filters[e.GetAttribute("id")] = new SimFilter(server, e.GetAttribute("id"), e.GetAttribute("name"),
 					e.GetAttribute("readers").Split(new char[] { ' ' }, StringSplitOptions.RemoveEmptyEntries));
+				filters[e.GetAttribute("id")].DataLength = e.HasAttribute("dataLength") ? Convert.ToInt32(e.GetAttribute("dataLength")) : 0;
+			}
 		}
 
 		public override object InitializeLifetimeService() { return null; }
@@ -271,6 +274,8 @@ namespace RFIDServer
 		private readonly Dictionary<string, string> lastTags = new Dictionary<string, string>();
 		private readonly Timer timer;
 		public volatile bool Enabled = true;
+		/// <summary>The bytes of each tag's data, from its start, that the filter's web-service clients get.</summary>
+		public int DataLength;
 
 		public SimFilter(Server server, string id, string name, string[] readerIds)
 		{
