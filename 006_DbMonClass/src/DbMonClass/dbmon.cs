@@ -43,5 +43,108 @@ namespace DbMonClass
 			// Starts with no listeners.
 			TraceMonitorMessage=null;
 		}
+
+		private const uint PAGE_READWRITE=4;
+		private const uint FILE_MAP_READ=4;
+		private const uint BUFFER_SIZE=4096;
+		private const uint WAIT_OBJECT_0=0;
+		private const int THREAD_PRIORITY_TIME_CRITICAL=15;
+
+		[StructLayout(LayoutKind.Sequential)]
+		private struct SecurityAttributes
+		{
+			public int nLength;
+			public IntPtr lpSecurityDescriptor;
+			public int bInheritHandle;
+		}
+
+		private IntPtr _bufferReady, _dataReady, _mapping, _view;
+
+		/// <summary>
+		/// Opens the shared DBWIN buffer and its events, open to every process, and monitors it on a
+		/// background thread until _active is set false. Throws what the system calls throw when the
+		/// monitor cannot start (there is no Windows kernel, or a handle cannot be opened).
+		/// </summary>
+		public void Start()
+		{
+			IntPtr sd=Marshal.AllocHGlobal(64);
+			IntPtr sa=Marshal.AllocHGlobal(Marshal.SizeOf(typeof(SecurityAttributes)));
+			IntPtr readyName=Marshal.StringToHGlobalAnsi("DBWIN_BUFFER_READY");
+			IntPtr dataName=Marshal.StringToHGlobalAnsi("DBWIN_DATA_READY");
+			IntPtr bufferName=Marshal.StringToHGlobalAnsi("DBWIN_BUFFER");
+			try
+			{
+				if (Module.InitializeSecurityDescriptor(sd, 1)==0 || Module.SetSecurityDescriptorDacl(sd, 1, IntPtr.Zero, 0)==0)
+					throw new ApplicationException("The debug monitor's security descriptor failed: error "+Module.GetLastError());
+				SecurityAttributes attributes=new SecurityAttributes();
+				attributes.nLength=Marshal.SizeOf(typeof(SecurityAttributes));
+				attributes.lpSecurityDescriptor=sd;
+				Marshal.StructureToPtr(attributes, sa, false);
+
+				_bufferReady=Open(Module.CreateEventA(sa, 0, 0, readyName), "DBWIN_BUFFER_READY");
+				_dataReady=Open(Module.CreateEventA(sa, 0, 0, dataName), "DBWIN_DATA_READY");
+				_mapping=Open(Module.CreateFileMappingA(new IntPtr(-1), sa, PAGE_READWRITE, 0, BUFFER_SIZE, bufferName), "DBWIN_BUFFER");
+				_view=Open(Module.MapViewOfFile(_mapping, FILE_MAP_READ, 0, 0, 0), "the view of DBWIN_BUFFER");
+			}
+			catch
+			{
+				Close();
+				throw;
+			}
+			finally
+			{
+				Marshal.FreeHGlobal(bufferName);
+				Marshal.FreeHGlobal(dataName);
+				Marshal.FreeHGlobal(readyName);
+				Marshal.FreeHGlobal(sa);
+				Marshal.FreeHGlobal(sd);
+			}
+			_active=true;
+			System.Threading.Thread monitor=new System.Threading.Thread(new System.Threading.ThreadStart(Monitor));
+			monitor.IsBackground=true;
+			monitor.Start();
+		}
+
+		private static IntPtr Open(IntPtr handle, string name)
+		{
+			if (handle==IntPtr.Zero)
+				throw new ApplicationException("Cannot open "+name+": error "+Module.GetLastError());
+			return handle;
+		}
+
+		/// <summary>Raises TraceMonitorMessage for each message written to the buffer, while _active.</summary>
+		private unsafe void Monitor()
+		{
+			try
+			{
+				Module.SetThreadPriority(Module.GetCurrentThread(), THREAD_PRIORITY_TIME_CRITICAL);
+				Module.SetEvent(_bufferReady);
+				while (_active)
+				{
+					// Waits in short steps, so that setting _active false ends the thread.
+					if (Module.WaitForSingleObject(_dataReady, 100)!=WAIT_OBJECT_0)
+						continue;
+					int* processId=(int*)_view.ToPointer();
+					TraceMonitorEventHandler handler=TraceMonitorMessage;
+					if (handler!=null)
+						handler(this, new TraceMonitorEventArgs(*processId, (sbyte*)(processId+1)));
+					Module.SetEvent(_bufferReady);
+				}
+			}
+			finally
+			{
+				Close();
+			}
+		}
+
+		private void Close()
+		{
+			if (_view!=IntPtr.Zero)
+				Module.UnmapViewOfFile(_view);
+			foreach (IntPtr handle in new IntPtr[] {_mapping, _dataReady, _bufferReady})
+				if (handle!=IntPtr.Zero)
+					Module.CloseHandle(handle);
+			_view=_mapping=_dataReady=_bufferReady=IntPtr.Zero;
+		}
 	}
 }
