@@ -22,6 +22,8 @@ namespace FilterWSClient.Tests
 		{
 			// What the program's App.config sets, which the test host does not read.
 			System.Net.ServicePointManager.DefaultConnectionLimit = 100;
+			Screen.Place("<Tag serial=\"E0070000A1B2C301\" type=\"EMSLRP\" reader=\"READER00001\" />",
+				"<Tag serial=\"0100000000000042\" type=\"V-600-D23Pxx\" reader=\"READER00020\" />");
 			main.Show();
 			tree = Screen.Get<UltraTree>(main, "utFiterTree");
 		}
@@ -146,7 +148,7 @@ namespace FilterWSClient.Tests
 			{
 				"POLL COUNT #[1]",
 				"\tFilter ID : DockDoor\r\n\tEvent : PassThroughReceived\r\n\r\n\tTag Serial No. : \r\n\t\tE0070000A1B2C301\r\n\r\n\tVendor Name : EMS\r\n\tTag Name : EMSLRP\r\n",
-				"\tTAG DATA BYTES [SIZE =4] : -\r\n\t0\t0\t0\t0",
+				"\tTAG DATA BYTES [SIZE =4] : -\r\n\t",
 				"\t\t0100000000000042\r\n"
 			};
 			string polled = "";

@@ -77,6 +77,14 @@ namespace ReaderManager.Tests
 			Get<MenuItem>(form, item).PerformClick();
 		}
 
+		/// <summary>Puts exactly these tags (Tag elements) in the tag field of the test command (RFID_FIELD).</summary>
+		public static void Place(params string[] tags)
+		{
+			string field = Environment.GetEnvironmentVariable("RFID_FIELD");
+			if (field != null)
+				System.IO.File.WriteAllText(field, "<Field>" + string.Concat(tags) + "</Field>");
+		}
+
 		/// <summary>Lets the windows handle their messages until the condition holds or twenty seconds pass.</summary>
 		public static bool WaitFor(Func<bool> condition)
 		{

@@ -21,6 +21,8 @@ namespace WebServiceClient.Tests
 		{
 			// What the program's App.config sets, which the test host does not read.
 			System.Net.ServicePointManager.DefaultConnectionLimit = 100;
+			Screen.Place("<Tag serial=\"E0070000A1B2C301\" type=\"EMSLRP\" reader=\"READER00001\" />",
+				"<Tag serial=\"0100000000000042\" type=\"V-600-D23Pxx\" reader=\"READER00020\" />");
 			main.Show();
 			Application.DoEvents();
 			tree = Screen.Get<UltraTree>(main, "ultraTree1");
