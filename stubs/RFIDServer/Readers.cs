@@ -16,9 +16,9 @@ namespace RFIDServer
 	{
 		protected readonly Server server;
 		private readonly string readerId, vendor, model, configFile;
-		private readonly Dictionary<PacketAction, List<RFIDReaderEventHandler>> handlers =
-			new Dictionary<PacketAction, List<RFIDReaderEventHandler>>();
-		private readonly List<RFIDReaderEventHandler> exceptionHandlers = new List<RFIDReaderEventHandler>();
+		private readonly Dictionary<PacketAction, Listeners<RFIDReaderEventHandler>> handlers =
+			new Dictionary<PacketAction, Listeners<RFIDReaderEventHandler>>();
+		private readonly Listeners<RFIDReaderEventHandler> exceptionHandlers = new Listeners<RFIDReaderEventHandler>();
 		private Timer continuousRead;
 		private List<string> seen = new List<string>();
 		private bool active = true;
@@ -31,7 +31,7 @@ namespace RFIDServer
 			this.model = model;
 			this.configFile = configFile;
 			foreach (PacketAction action in new PacketAction[] { PacketAction.Sent, PacketAction.Received, PacketAction.ReceivedNext })
-				handlers[action] = new List<RFIDReaderEventHandler>();
+				handlers[action] = new Listeners<RFIDReaderEventHandler>();
 		}
 
 		public override object InitializeLifetimeService() { return null; }
@@ -295,38 +295,23 @@ namespace RFIDServer
 
 		#region Events
 
-		public void AddReaderEventSentHandler(RFIDReaderEventHandler handler) { Add(handlers[PacketAction.Sent], handler); }
-		public void AddReaderEventReceivedHandler(RFIDReaderEventHandler handler) { Add(handlers[PacketAction.Received], handler); }
-		public void AddReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { Add(handlers[PacketAction.ReceivedNext], handler); }
-		public void AddReaderEventExceptionHandler(RFIDReaderEventHandler handler) { Add(exceptionHandlers, handler); }
-		public void RemoveReaderEventSentHandler(RFIDReaderEventHandler handler) { Remove(handlers[PacketAction.Sent], handler); }
-		public void RemoveReaderEventReceivedHandler(RFIDReaderEventHandler handler) { Remove(handlers[PacketAction.Received], handler); }
-		public void RemoveReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { Remove(handlers[PacketAction.ReceivedNext], handler); }
-		public void RemoveReaderEventExceptionHandler(RFIDReaderEventHandler handler) { Remove(exceptionHandlers, handler); }
+		public void AddReaderEventSentHandler(RFIDReaderEventHandler handler) { handlers[PacketAction.Sent].Add(handler); }
+		public void AddReaderEventReceivedHandler(RFIDReaderEventHandler handler) { handlers[PacketAction.Received].Add(handler); }
+		public void AddReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { handlers[PacketAction.ReceivedNext].Add(handler); }
+		public void AddReaderEventExceptionHandler(RFIDReaderEventHandler handler) { exceptionHandlers.Add(handler); }
+		public void RemoveReaderEventSentHandler(RFIDReaderEventHandler handler) { handlers[PacketAction.Sent].Remove(handler); }
+		public void RemoveReaderEventReceivedHandler(RFIDReaderEventHandler handler) { handlers[PacketAction.Received].Remove(handler); }
+		public void RemoveReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { handlers[PacketAction.ReceivedNext].Remove(handler); }
+		public void RemoveReaderEventExceptionHandler(RFIDReaderEventHandler handler) { exceptionHandlers.Remove(handler); }
 
 		public int ListenerCount(PacketAction action)
 		{
-			lock (handlers) return handlers[action].Count;
+			return handlers[action].Count;
 		}
 
 		public int ExceptionListenerCount
 		{
-			get { lock (handlers) return exceptionHandlers.Count; }
-		}
-
-		protected void Add(List<RFIDReaderEventHandler> list, RFIDReaderEventHandler handler)
-		{
-			if (handler != null)
-				lock (handlers) list.Add(handler);
-		}
-
-		/// <summary>Removes a handler, also when the client passes a fresh wrapper of the same target.</summary>
-		protected void Remove(List<RFIDReaderEventHandler> list, RFIDReaderEventHandler handler)
-		{
-			if (handler == null)
-				return;
-			lock (handlers)
-				list.RemoveAll(delegate(RFIDReaderEventHandler h) { return Server.SameHandler(h, handler); });
+			get { return exceptionHandlers.Count; }
 		}
 
 		protected void Fire(PacketAction action, Hashtable paramHash)
@@ -334,13 +319,13 @@ namespace RFIDServer
 			Fire(handlers[action], action, paramHash, readerId);
 		}
 
-		protected void Fire(List<RFIDReaderEventHandler> list, PacketAction action, Hashtable paramHash, string fromReaderId)
+		protected void Fire(Listeners<RFIDReaderEventHandler> list, PacketAction action, Hashtable paramHash, string fromReaderId)
 		{
 			RFIDReaderEventArgs args = new RFIDReaderEventArgs();
 			args.Action = action;
 			args.ParamHash = paramHash;
 			args.ReaderId = fromReaderId;
-			Raise(list, args);
+			list.Raise("Reader " + readerId, h => h(this, args));
 		}
 
 		protected void FireException(Exception ex)
@@ -349,26 +334,7 @@ namespace RFIDServer
 			args.Action = PacketAction.Received;
 			args.Exception = new Exception(ex.Message);
 			args.ReaderId = readerId;
-			Raise(exceptionHandlers, args);
-		}
-
-		private void Raise(List<RFIDReaderEventHandler> list, RFIDReaderEventArgs args)
-		{
-			RFIDReaderEventHandler[] targets;
-			lock (handlers) targets = list.ToArray();
-			foreach (RFIDReaderEventHandler h in targets)
-			{
-				try
-				{
-					h(this, args);
-				}
-				catch (Exception ex)
-				{
-					// A listener that is gone is dropped.
-					Console.WriteLine("Reader " + readerId + ": dropping a listener: " + ex.Message);
-					lock (handlers) list.Remove(h);
-				}
-			}
+			exceptionHandlers.Raise("Reader " + readerId, h => h(this, args));
 		}
 
 		#endregion
@@ -382,13 +348,13 @@ namespace RFIDServer
 	/// <summary>An EMS reader (232, 422 or 485): BlockRead on top of the common commands.</summary>
 	public class EMSReader : SimReader, IEMSReader
 	{
-		protected readonly List<RFIDReaderEventHandler> customHandlers = new List<RFIDReaderEventHandler>();
+		protected readonly Listeners<RFIDReaderEventHandler> customHandlers = new Listeners<RFIDReaderEventHandler>();
 
 		public EMSReader(Server server, string readerId, string vendor, string model, string configFile)
 			: base(server, readerId, vendor, model, configFile) { }
 
-		public void AddCustomReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { Add(customHandlers, handler); }
-		public void RemoveCustomReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { Remove(customHandlers, handler); }
+		public void AddCustomReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { customHandlers.Add(handler); }
+		public void RemoveCustomReaderEventReceivedNextHandler(RFIDReaderEventHandler handler) { customHandlers.Remove(handler); }
 
 		/// <summary>Reads memory bank 1 (serial number) or 3 (user data) of the tag, up to the length asked.</summary>
 		public void BlockRead(Hashtable inParams, out Hashtable outParams)

@@ -268,9 +268,9 @@ namespace RFIDServer
 		private readonly Server server;
 		private readonly string id, name;
 		private readonly string[] readerIds;
-		private readonly List<RFIDEventHandler> aggregate = new List<RFIDEventHandler>();
-		private readonly List<RFIDEventHandler> passThrough = new List<RFIDEventHandler>();
-		private readonly List<RFIDEventHandler> exception = new List<RFIDEventHandler>();
+		private readonly Listeners<RFIDEventHandler> aggregate = new Listeners<RFIDEventHandler>();
+		private readonly Listeners<RFIDEventHandler> passThrough = new Listeners<RFIDEventHandler>();
+		private readonly Listeners<RFIDEventHandler> exception = new Listeners<RFIDEventHandler>();
 		private readonly Dictionary<string, string> lastTags = new Dictionary<string, string>();
 		private readonly Timer timer;
 		public volatile bool Enabled = true;
@@ -294,44 +294,32 @@ namespace RFIDServer
 
 		public event RFIDEventHandler OnAggregateEventReceived
 		{
-			add { Add(aggregate, value); }
-			remove { Remove(aggregate, value); }
+			add { aggregate.Add(value); }
+			remove { aggregate.Remove(value); }
 		}
 
 		public event RFIDEventHandler OnPassThroughEventReceived
 		{
-			add { Add(passThrough, value); }
-			remove { Remove(passThrough, value); }
+			add { passThrough.Add(value); }
+			remove { passThrough.Remove(value); }
 		}
 
 		public event RFIDEventHandler OnFilterEventException
 		{
-			add { Add(exception, value); }
-			remove { Remove(exception, value); }
+			add { exception.Add(value); }
+			remove { exception.Remove(value); }
 		}
 
-		public void AddAggregateEventReceivedHandler(RFIDEventHandler handler) { Add(aggregate, handler); }
-		public void AddPassThroughEventReceivedHandler(RFIDEventHandler handler) { Add(passThrough, handler); }
-		public void AddFilterEventExceptionHandler(RFIDEventHandler handler) { Add(exception, handler); }
-		public void RemoveAggregateEventReceivedHandler(RFIDEventHandler handler) { Remove(aggregate, handler); }
-		public void RemovePassThroughEventReceivedHandler(RFIDEventHandler handler) { Remove(passThrough, handler); }
-		public void RemoveFilterEventExceptionHandler(RFIDEventHandler handler) { Remove(exception, handler); }
+		public void AddAggregateEventReceivedHandler(RFIDEventHandler handler) { aggregate.Add(handler); }
+		public void AddPassThroughEventReceivedHandler(RFIDEventHandler handler) { passThrough.Add(handler); }
+		public void AddFilterEventExceptionHandler(RFIDEventHandler handler) { exception.Add(handler); }
+		public void RemoveAggregateEventReceivedHandler(RFIDEventHandler handler) { aggregate.Remove(handler); }
+		public void RemovePassThroughEventReceivedHandler(RFIDEventHandler handler) { passThrough.Remove(handler); }
+		public void RemoveFilterEventExceptionHandler(RFIDEventHandler handler) { exception.Remove(handler); }
 
 		public string DisplayCmdParameters(string readerId, string caption, Hashtable paramHash)
 		{
 			return Server.Display("[" + readerId + "] " + caption, paramHash);
-		}
-
-		private void Add(List<RFIDEventHandler> list, RFIDEventHandler handler)
-		{
-			if (handler != null)
-				lock (lastTags) list.Add(handler);
-		}
-
-		private void Remove(List<RFIDEventHandler> list, RFIDEventHandler handler)
-		{
-			if (handler != null)
-				lock (lastTags) list.RemoveAll(delegate(RFIDEventHandler h) { return Server.SameHandler(h, handler); });
 		}
 
 		private void Poll(object state)
@@ -340,9 +328,8 @@ namespace RFIDServer
 			{
 				if (!Enabled)
 					return;
-				lock (lastTags)
-					if (aggregate.Count + passThrough.Count + exception.Count == 0)
-						return;
+				if (aggregate.Count + passThrough.Count + exception.Count == 0)
+					return;
 				foreach (string readerId in readerIds)
 				{
 					try
@@ -389,20 +376,53 @@ namespace RFIDServer
 			return args;
 		}
 
-		private void Raise(List<RFIDEventHandler> list, RFIDFilterEventArgs args)
+		private void Raise(Listeners<RFIDEventHandler> list, RFIDFilterEventArgs args)
 		{
-			RFIDEventHandler[] targets;
-			lock (lastTags) targets = list.ToArray();
-			foreach (RFIDEventHandler h in targets)
+			list.Raise("Filter " + id, h => h(this, args));
+		}
+	}
+
+	/// <summary>
+	/// The listeners of an event, mostly remote clients: a handler is removed also by a fresh
+	/// wrapper of the same target, and one that fails when it is called is dropped.
+	/// </summary>
+	public class Listeners<T> where T : Delegate
+	{
+		private readonly List<T> list = new List<T>();
+
+		public int Count
+		{
+			get { lock (list) return list.Count; }
+		}
+
+		public void Add(T handler)
+		{
+			if (handler != null)
+				lock (list) list.Add(handler);
+		}
+
+		public void Remove(T handler)
+		{
+			if (handler != null)
+				lock (list) list.RemoveAll(h => Server.SameHandler(h, handler));
+		}
+
+		/// <summary>Calls each listener in turn; owner names the source in the line that says a listener was dropped.</summary>
+		public void Raise(string owner, Action<T> call)
+		{
+			T[] targets;
+			lock (list) targets = list.ToArray();
+			foreach (T h in targets)
 			{
 				try
 				{
-					h(this, args);
+					call(h);
 				}
 				catch (Exception ex)
 				{
-					Console.WriteLine("Filter " + id + ": dropping a listener: " + ex.Message);
-					lock (lastTags) list.Remove(h);
+					// A listener that is gone is dropped.
+					Console.WriteLine(owner + ": dropping a listener: " + ex.Message);
+					lock (list) list.Remove(h);
 				}
 			}
 		}

@@ -52,52 +52,27 @@ namespace RFIDServer
 		{
 			try
 			{
+				string path = context.Request.Url.AbsolutePath.TrimEnd('/');
 				KeyValuePair<Type, object> service;
-				if (!services.TryGetValue(context.Request.Url.AbsolutePath.TrimEnd('/'), out service))
+				if (!services.TryGetValue(path, out service))
 				{
 					context.Response.StatusCode = 404;
 					context.Response.Close();
 					return;
 				}
 				string action = (context.Request.Headers["SOAPAction"] ?? "").Trim('"');
-				MethodInfo operation = null;
-				SoapRpcMethodAttribute rpc = null;
-				foreach (MethodInfo m in service.Key.GetMethods())
-				{
-					SoapRpcMethodAttribute a = (SoapRpcMethodAttribute)Attribute.GetCustomAttribute(m, typeof(SoapRpcMethodAttribute));
-					if (a != null && a.Action == action)
-					{
-						operation = m;
-						rpc = a;
-					}
-				}
-				if (operation == null)
-					throw new InvalidOperationException("No operation has the SOAP action " + action + ".");
-
-				List<XmlReflectionMember> inMembers = new List<XmlReflectionMember>();
-				foreach (ParameterInfo p in operation.GetParameters())
-					inMembers.Add(new XmlReflectionMember { MemberName = p.Name, MemberType = p.ParameterType, SoapAttributes = new SoapAttributes(p) });
-				List<XmlReflectionMember> outMembers = new List<XmlReflectionMember>();
-				if (operation.ReturnType != typeof(void))
-					outMembers.Add(new XmlReflectionMember { MemberName = "return", MemberType = operation.ReturnType, SoapAttributes = new SoapAttributes(operation.ReturnParameter) });
-				XmlSerializer[] serializers = new XmlSerializer[]
-				{
-					Serializer(service.Key, operation.Name, rpc.RequestNamespace, inMembers),
-					Serializer(service.Key, operation.Name + "Response", rpc.ResponseNamespace, outMembers)
-				};
+				Operation operation = Find(path, service, action);
 
 				XmlReader reader = XmlReader.Create(context.Request.InputStream);
 				reader.ReadToFollowing("Body", SoapNs);
 				reader.ReadStartElement("Body", SoapNs);
 				reader.MoveToContent();
-				object[] args = (object[])serializers[0].Deserialize(reader, EncodingNs);
+				object[] args = (object[])operation.Request.Deserialize(reader, EncodingNs);
 
-				Type[] types = Array.ConvertAll(operation.GetParameters(), p => p.ParameterType);
-				MethodInfo implementation = service.Value.GetType().GetMethod(operation.Name, types);
 				object result;
 				try
 				{
-					result = implementation.Invoke(service.Value, args);
+					result = operation.Implementation.Invoke(service.Value, args);
 				}
 				catch (TargetInvocationException ex)
 				{
@@ -107,7 +82,7 @@ namespace RFIDServer
 				Reply(context, 200, w =>
 				{
 					w.WriteAttributeString("soap", "encodingStyle", SoapNs, EncodingNs);
-					serializers[1].Serialize(w, outMembers.Count == 0 ? new object[0] : new object[] { result }, new XmlSerializerNamespaces(), EncodingNs);
+					operation.Response.Serialize(w, operation.Returns ? new object[] { result } : new object[0], new XmlSerializerNamespaces(), EncodingNs);
 				});
 			}
 			catch (Exception ex)
@@ -120,6 +95,55 @@ namespace RFIDServer
 					w.WriteElementString("faultstring", ex.Message);
 					w.WriteEndElement();
 				});
+			}
+		}
+
+		/// <summary>An operation of a contract: the implementation's method of its name and its message serializers.</summary>
+		private class Operation
+		{
+			public MethodInfo Implementation;
+			public XmlSerializer Request, Response;
+			public bool Returns;
+		}
+
+		private readonly Dictionary<string, Operation> operations = new Dictionary<string, Operation>();
+
+		/// <summary>The operation of the service's contract with that SOAP action, made on its first call.</summary>
+		private Operation Find(string path, KeyValuePair<Type, object> service, string action)
+		{
+			Type contract = service.Key;
+			lock (operations)
+			{
+				Operation found;
+				if (operations.TryGetValue(path + " " + action, out found))
+					return found;
+				MethodInfo method = null;
+				SoapRpcMethodAttribute rpc = null;
+				foreach (MethodInfo m in contract.GetMethods())
+				{
+					SoapRpcMethodAttribute a = (SoapRpcMethodAttribute)Attribute.GetCustomAttribute(m, typeof(SoapRpcMethodAttribute));
+					if (a != null && a.Action == action)
+					{
+						method = m;
+						rpc = a;
+					}
+				}
+				if (method == null)
+					throw new InvalidOperationException("No operation has the SOAP action " + action + ".");
+
+				List<XmlReflectionMember> inMembers = new List<XmlReflectionMember>();
+				foreach (ParameterInfo p in method.GetParameters())
+					inMembers.Add(new XmlReflectionMember { MemberName = p.Name, MemberType = p.ParameterType, SoapAttributes = new SoapAttributes(p) });
+				List<XmlReflectionMember> outMembers = new List<XmlReflectionMember>();
+				if (method.ReturnType != typeof(void))
+					outMembers.Add(new XmlReflectionMember { MemberName = "return", MemberType = method.ReturnType, SoapAttributes = new SoapAttributes(method.ReturnParameter) });
+				found = new Operation();
+				found.Implementation = service.Value.GetType().GetMethod(method.Name, Array.ConvertAll(method.GetParameters(), p => p.ParameterType));
+				found.Request = Serializer(contract, method.Name, rpc.RequestNamespace, inMembers);
+				found.Response = Serializer(contract, method.Name + "Response", rpc.ResponseNamespace, outMembers);
+				found.Returns = outMembers.Count > 0;
+				operations[path + " " + action] = found;
+				return found;
 			}
 		}
 

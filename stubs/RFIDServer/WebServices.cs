@@ -53,10 +53,44 @@ namespace RFIDServer
 		}
 	}
 
+	/// <summary>The client sessions of a service by client id.</summary>
+	public class TagSessions
+	{
+		private readonly Dictionary<string, TagSession> sessions = new Dictionary<string, TagSession>();
+
+		/// <summary>Records the session under a new client id, which it returns.</summary>
+		public string Open(TagSession session)
+		{
+			string id = Guid.NewGuid().ToString();
+			lock (sessions) sessions[id] = session;
+			return id;
+		}
+
+		/// <summary>The session of the client, or null when it has none.</summary>
+		public TagSession Find(string id)
+		{
+			TagSession session;
+			lock (sessions)
+				return id != null && sessions.TryGetValue(id, out session) ? session : null;
+		}
+
+		/// <summary>Ends the session of the client and returns it, or null when it had none.</summary>
+		public TagSession Close(string id)
+		{
+			lock (sessions)
+			{
+				TagSession session = Find(id);
+				if (session != null)
+					sessions.Remove(id);
+				return session;
+			}
+		}
+	}
+
 	public class FilterService
 	{
 		private readonly Server server;
-		private readonly Dictionary<string, TagSession> sessions = new Dictionary<string, TagSession>();
+		private readonly TagSessions sessions = new TagSessions();
 
 		public FilterService(Server server)
 		{
@@ -80,16 +114,14 @@ namespace RFIDServer
 			};
 			session.Handler = handler;
 			filter.AddPassThroughEventReceivedHandler(handler);
-			string clientID = Guid.NewGuid().ToString();
-			lock (sessions) sessions[clientID] = session;
-			return clientID;
+			return sessions.Open(session);
 		}
 
 		public string StopFilter(string clientID)
 		{
 			TagSession session = Session(clientID);
 			server.Filters.Filter(session.SourceId).RemovePassThroughEventReceivedHandler((RFIDEventHandler)session.Handler);
-			lock (sessions) sessions.Remove(clientID);
+			sessions.Close(clientID);
 			return clientID;
 		}
 
@@ -120,14 +152,16 @@ namespace RFIDServer
 		{
 			WSF.TagOutParameters result = new WSF.TagOutParameters();
 			result.commandEcho = "PollTagData";
+			TagSession session = Session(clientID);
+			int dataLength = server.Filters.Filter(session.SourceId).DataLength;
 			List<WSF.RFIDWSTag> tags = new List<WSF.RFIDWSTag>();
-			foreach (KeyValuePair<string, RFIDTag> t in Session(clientID).Take(pollTagDataInputParameters.noOfTag, pollTagDataInputParameters.timeOut))
+			foreach (KeyValuePair<string, RFIDTag> t in session.Take(pollTagDataInputParameters.noOfTag, pollTagDataInputParameters.timeOut))
 			{
 				WSF.RFIDWSTag tag = new WSF.RFIDWSTag();
 				Fill(t.Value, t.Key, out tag.tagSerialNo, out tag.tagData, out tag.vendorName, out tag.description, out tag.tagName,
 					out tag.readerId, out tag.tagSNSizeInBytes, out tag.tagDataSizeInBytes, out tag.tagDataXml, out tag.EPCTagSN_URN, out tag.eventType);
-				tag.filterId = Session(clientID).SourceId;
-				int length = Math.Min(server.Filters.Filter(tag.filterId).DataLength, tag.tagDataSizeInBytes);
+				tag.filterId = session.SourceId;
+				int length = Math.Min(dataLength, tag.tagDataSizeInBytes);
 				tag.tagData = length == 0 ? null : t.Value.GetTagData(0, length);
 				tag.tagDataSizeInBytes = length;
 				tags.Add(tag);
@@ -145,10 +179,9 @@ namespace RFIDServer
 
 		private TagSession Session(string clientID)
 		{
-			TagSession session;
-			lock (sessions)
-				if (clientID == null || !sessions.TryGetValue(clientID, out session))
-					throw new ArgumentException("Client " + clientID + " has no session.");
+			TagSession session = sessions.Find(clientID);
+			if (session == null)
+				throw new ArgumentException("Client " + clientID + " has no session.");
 			return session;
 		}
 
@@ -173,7 +206,7 @@ namespace RFIDServer
 	public class ReaderService
 	{
 		private readonly Server server;
-		private readonly Dictionary<string, TagSession> sessions = new Dictionary<string, TagSession>();
+		private readonly TagSessions sessions = new TagSessions();
 		private readonly List<string> disabled = new List<string>();
 		private readonly Dictionary<string, SortedDictionary<string, int>> aleListeners = new Dictionary<string, SortedDictionary<string, int>>(StringComparer.OrdinalIgnoreCase);
 		private int aleCount;
@@ -249,6 +282,14 @@ namespace RFIDServer
 			return outParams[key] == null ? null : outParams[key].ToString();
 		}
 
+		/// <summary>The three fields that every command's result carries.</summary>
+		private static void Result(Hashtable outParams, out string commandEcho, out string executeStatus, out string errorDescription)
+		{
+			commandEcho = Text(outParams, "CommandEcho");
+			executeStatus = Text(outParams, "ExecuteStatus");
+			errorDescription = Text(outParams, "ErrorDescription");
+		}
+
 		private static WSR.RFIDWSTag[] Tags(Hashtable outParams, string eventType)
 		{
 			List<WSR.RFIDWSTag> tags = new List<WSR.RFIDWSTag>();
@@ -280,9 +321,7 @@ namespace RFIDServer
 		{
 			Hashtable outParams = Execute(readerId, RFIDCommandOpCode.ReadTagID, new Hashtable());
 			WSR.ReadTagIDOutputParameters result = new WSR.ReadTagIDOutputParameters();
-			result.commandEcho = Text(outParams, "CommandEcho");
-			result.executeStatus = Text(outParams, "ExecuteStatus");
-			result.errorDescription = Text(outParams, "ErrorDescription");
+			Result(outParams, out result.commandEcho, out result.executeStatus, out result.errorDescription);
 			result.tags = Tags(outParams, "ReadTagID");
 			result.numberOfTags = result.tags.Length;
 			return result;
@@ -296,9 +335,7 @@ namespace RFIDServer
 			inParams[RFIDInParamOpCode.Timeout] = tagInputParam.timeout;
 			Hashtable outParams = Execute(readerId, RFIDCommandOpCode.ReadTagData, inParams);
 			WSR.ReadTagDataOutputParameters result = new WSR.ReadTagDataOutputParameters();
-			result.commandEcho = Text(outParams, "CommandEcho");
-			result.executeStatus = Text(outParams, "ExecuteStatus");
-			result.errorDescription = Text(outParams, "ErrorDescription");
+			Result(outParams, out result.commandEcho, out result.executeStatus, out result.errorDescription);
 			result.tags = Tags(outParams, "ReadTagData");
 			result.numberOfTags = result.tags.Length;
 			return result;
@@ -310,9 +347,7 @@ namespace RFIDServer
 			inParams[RFIDInParamOpCode.WriteData] = Bytes(inputParam.writeData, inputParam.writeLength);
 			Hashtable outParams = Execute(readerId, RFIDCommandOpCode.WriteTagID, inParams);
 			WSR.WriteTagIDOutputParameters result = new WSR.WriteTagIDOutputParameters();
-			result.commandEcho = Text(outParams, "CommandEcho");
-			result.executeStatus = Text(outParams, "ExecuteStatus");
-			result.errorDescription = Text(outParams, "ErrorDescription");
+			Result(outParams, out result.commandEcho, out result.executeStatus, out result.errorDescription);
 			return result;
 		}
 
@@ -324,9 +359,7 @@ namespace RFIDServer
 			inParams[RFIDInParamOpCode.WriteData] = Bytes(inputParam.writeData, inputParam.writeLength);
 			Hashtable outParams = Execute(readerId, RFIDCommandOpCode.WriteTagData, inParams);
 			WSR.WriteTagDataOutputParameters result = new WSR.WriteTagDataOutputParameters();
-			result.commandEcho = Text(outParams, "CommandEcho");
-			result.executeStatus = Text(outParams, "ExecuteStatus");
-			result.errorDescription = Text(outParams, "ErrorDescription");
+			Result(outParams, out result.commandEcho, out result.executeStatus, out result.errorDescription);
 			return result;
 		}
 
@@ -340,27 +373,23 @@ namespace RFIDServer
 			};
 			session.Handler = handler;
 			reader.AddReaderEventReceivedNextHandler(handler);
-			string connID = Guid.NewGuid().ToString();
-			lock (sessions) sessions[connID] = session;
-			return connID;
+			return sessions.Open(session);
 		}
 
 		public bool DeRegisterClient(string connID)
 		{
-			TagSession session;
-			lock (sessions)
-				if (connID == null || !sessions.TryGetValue(connID, out session) || !sessions.Remove(connID))
-					return false;
+			TagSession session = sessions.Close(connID);
+			if (session == null)
+				return false;
 			Reader(session.SourceId).RemoveReaderEventReceivedNextHandler((RFIDReaderEventHandler)session.Handler);
 			return true;
 		}
 
 		public WSR.RFIDWSTag[] PollTagData(string connID, WSR.PollTagDataInputParameters inputParam)
 		{
-			TagSession session;
-			lock (sessions)
-				if (connID == null || !sessions.TryGetValue(connID, out session))
-					throw new ArgumentException("Client " + connID + " is not registered.");
+			TagSession session = sessions.Find(connID);
+			if (session == null)
+				throw new ArgumentException("Client " + connID + " is not registered.");
 			List<WSR.RFIDWSTag> tags = new List<WSR.RFIDWSTag>();
 			foreach (KeyValuePair<string, RFIDTag> t in session.Take(inputParam.noOfTag, inputParam.timeOut))
 				tags.Add(Tag(t.Value, t.Key));
@@ -371,9 +400,7 @@ namespace RFIDServer
 		{
 			Hashtable outParams = Execute(readerId, RFIDCommandOpCode.ContinuousRead, new Hashtable());
 			WSR.StartContinuousReadOutputParameters result = new WSR.StartContinuousReadOutputParameters();
-			result.commandEcho = Text(outParams, "CommandEcho");
-			result.executeStatus = Text(outParams, "ExecuteStatus");
-			result.errorDescription = Text(outParams, "ErrorDescription");
+			Result(outParams, out result.commandEcho, out result.executeStatus, out result.errorDescription);
 			return result;
 		}
 
@@ -381,9 +408,7 @@ namespace RFIDServer
 		{
 			Hashtable outParams = Execute(readerId, RFIDCommandOpCode.StopContinuousRead, new Hashtable());
 			WSR.StopContinuousReadOutputParameters result = new WSR.StopContinuousReadOutputParameters();
-			result.commandEcho = Text(outParams, "CommandEcho");
-			result.executeStatus = Text(outParams, "ExecuteStatus");
-			result.errorDescription = Text(outParams, "ErrorDescription");
+			Result(outParams, out result.commandEcho, out result.executeStatus, out result.errorDescription);
 			return result;
 		}
 
