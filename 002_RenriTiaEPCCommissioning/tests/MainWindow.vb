@@ -1,4 +1,3 @@
-Imports System.Configuration
 Imports System.Reflection
 Imports RenriTia.EPCCommissioning.Forms
 
@@ -27,30 +26,11 @@ Public MustInherit Class MainWindow
         Return main.MdiChildren.LastOrDefault()
     End Function
 
-    Protected Shared Function Field(form As Control, name As String) As Control
-        Return form.Controls.Find(name, True).Single()
-    End Function
-
-    Protected Shared Sub Click(form As Control, button As String)
-        CType(Field(form, button), Button).PerformClick()
-    End Sub
-
     ''' <summary>Picks the entry of a bound list whose display text is the one given.</summary>
     Protected Shared Sub Pick(form As Control, list As String, text As String)
         Dim box As ComboBox = Field(form, list)
         box.SelectedIndex = Enumerable.Range(0, box.Items.Count).First(Function(i) box.GetItemText(box.Items(i)) = text)
     End Sub
-
-    Protected Shared Function Scalar(sql As String, ParamArray values As Object()) As Object
-        Using connection As New SqlConnection(ConfigurationManager.AppSettings("ConnectionString"))
-            connection.Open()
-            Dim command As New SqlCommand(sql, connection)
-            For i As Integer = 0 To values.Length - 1
-                command.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Return command.ExecuteScalar()
-        End Using
-    End Function
 
     ''' <summary>A name no earlier run has used, short enough for every name column.</summary>
     Protected Shared Function Unique(prefix As String) As String

@@ -33,14 +33,6 @@ Public MustInherit Class POFEWindow
         Return main.ActiveMdiChild
     End Function
 
-    Protected Shared Function Field(form As Control, name As String) As Control
-        Return form.Controls.Find(name, True).Single()
-    End Function
-
-    Protected Shared Sub Click(form As Control, button As String)
-        CType(Field(form, button), Button).PerformClick()
-    End Sub
-
     Protected Shared Sub Pick(form As Control, list As String, text As String)
         Dim box As ComboBox = Field(form, list)
         box.SelectedIndex = box.Items.IndexOf(text)
@@ -52,17 +44,6 @@ Public MustInherit Class POFEWindow
         view.SelectedItems.Clear()
         view.Items.Cast(Of ListViewItem)().Single(Function(i) i.Text = text).Selected = True
     End Sub
-
-    Protected Shared Function Scalar(sql As String, ParamArray values As Object()) As Object
-        Using connection As New SqlConnection(ConfigurationManager.AppSettings("ConnectionString"))
-            connection.Open()
-            Dim command As New SqlCommand(sql, connection)
-            For i As Integer = 0 To values.Length - 1
-                command.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Return command.ExecuteScalar()
-        End Using
-    End Function
 
     Protected Shared Function Unique(prefix As String) As String
         Return prefix & (DateTime.Now.Ticks Mod 10000000000L).ToString()
