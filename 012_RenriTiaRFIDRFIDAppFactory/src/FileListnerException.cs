@@ -5,22 +5,22 @@ namespace RenriTia.RFID.RFIDAppFactory
 {
 	/// <summary>
 	/// Subclass of ListnerException so that handlers catching ListnerException also catch file
-	/// errors; every constructor passes null, so the message is lost.
+	/// errors.
 	/// </summary>
 	public class FileListnerException:ListnerException
 	{
 		#region Constructors
-		public FileListnerException(string msg) : base(null)
+		public FileListnerException(string msg) : base(msg)
 		{
 			
 		}
         
-		public FileListnerException(string msg,Exception ex):base(null)
+		public FileListnerException(string msg,Exception ex):base(msg,ex)
 		{
 			
 		}
         
-		public FileListnerException(string msgFormat,params object[] lstParam):base(null)
+		public FileListnerException(string msgFormat,params object[] lstParam):base(msgFormat,lstParam)
 		{
 			
 		}

@@ -6,20 +6,17 @@ namespace RenriTia.RFID.RFIDAppFactory
 	[Serializable]
 	public class ListnerException:GenericAppException
 	{
-		/// <summary>
-		/// The message and any inner exception are discarded; the base always receives null.
-		/// </summary>
-		public ListnerException(string msg) : base(null)
+		public ListnerException(string msg) : base(msg)
 		{
 
 		}
 
-		public ListnerException(string msg,Exception ex):base(null)
+		public ListnerException(string msg,Exception ex):base(msg,ex)
 		{
 
 		}
 
-		public ListnerException(string msgFormat,params object[] lstParam):base(null)
+		public ListnerException(string msgFormat,params object[] lstParam):base(string.Format(msgFormat,lstParam))
 		{
 
 		}

@@ -5,8 +5,12 @@ using RenriTia.Core.Logger;
 using System.Xml.Schema;
 using System.Threading;
 using System.Collections;
+using System.Text;
+using System.Xml.XPath;
+using System.Runtime.Remoting.Messaging;
 using RenriTia.RFID.KTRFIDApp;
-using Utils;
+using RenriTia.RFID;
+using Listner = RenriTia.Application.ListnerApplication;
 using RenriTia.Core.RemoteComponent;
 using RenriTia.Core.KTElement;
 
@@ -22,13 +26,13 @@ namespace RenriTia.RFID.RFIDAppFactory
 	{
 		#region Constants
 		/// <summary>
-		/// NO_TAG, TIME_OUT (2000, milliseconds by its name) and LOG_SIZE (100) are declared but
-		/// not read by any code shown.
+		/// The fetch thread takes up to NO_TAG tags at a time, waiting up to TIME_OUT milliseconds
+		/// (also the status thread's period); the last LOG_SIZE log and error records are kept.
 		/// </summary>
 		private const int NO_TAG=2;
 		private const int TIME_OUT=2000;
 		protected const int LOG_SIZE=100;
-		private static readonly ITraceLog m_Log;
+		private static readonly ITraceLog m_Log = TraceLogManager.GetLogger(typeof(RFIDAppBaseListener));
 		#endregion Constants
 		#region Constructor
 		/// <summary>
@@ -41,40 +45,77 @@ namespace RenriTia.RFID.RFIDAppFactory
 		
 		public void Dispose()
 		{
+			Close();
 		}
 
 		/// <summary>
-		/// The constructor ignores all arguments; no filter factory, id or config path is stored.
+		/// Reads the configuration that the application keeps in configBasePath, as appId.xml.
 		/// </summary>
-		public RFIDAppBaseListener(IRFIDFilterFactory filterFactory,string appId,string configBasePath)
+		public RFIDAppBaseListener(IRFIDFilterFactory filterFactory,string appId,string configBasePath) :
+			this(filterFactory,appId,new MemoryStream(File.ReadAllBytes(Path.Combine(configBasePath,appId + ".xml"))),configBasePath)
 		{
 		}
 		
 		public RFIDAppBaseListener(IRFIDFilterFactory filterFactory,string appId,Stream configStream,string configBasePath)
 		{
-			
+			m_filterFactory = filterFactory;
+			mAppID = appId;
+			mAppCATEGORY = GetType().Name;
+			mAppBasePath = configBasePath;
+			mConfigFileName = Path.Combine(configBasePath,appId + ".xml");
+			InitXDoc(configStream);
+			Save();
 		}
 		#endregion Constructor
 		
 		#region MethodsImplementation
+		/// <summary>
+		/// Replaces the configuration: the filters are subscribed to again and the file is saved.
+		/// </summary>
 		public virtual void SetFilterConfiguration(Stream configStream)
 		{
+			bool connected = m_RFIDFilter != null;
+			RemoveFilterEvtHandler();
+			InitXDoc(configStream);
+			Save();
+			if(connected)
+				InitFilter();
+			AddRecord(mQLog,"Configuration replaced. " + CurrentDateTime());
 		}
 		
 		/// <summary>
 		/// Virtual so that subclasses such as the file listener can handle tag arrays; the base
-		/// does nothing with wsTags, including null or empty arrays.
+		/// keeps a log record of them.
 		/// </summary>
-		public virtual void EvtDataHandler(TAGWrapper[] wsTags)
+		public virtual void EvtDataHandler(Listner.TAGWrapper[] wsTags)
 		{
+			AddRecord(mQLog,wsTags.Length + " tag(s) received. " + CurrentDateTime());
 		}
 		
 		public virtual void CloseInfo()
 		{
+			if(m_ErrorReport != null)
+				m_ErrorReport.Flush();
 		}
 
+		/// <summary>
+		/// Reads the settings that every listener has; subclasses add their own.
+		/// </summary>
 		public virtual void LoadConfigFile(XmlDocument xDoc)
 		{
+			XmlElement root = xDoc.DocumentElement;
+			mAppNAME = root.GetAttribute("Name").Length > 0 ? root.GetAttribute("Name") : mAppID;
+			mAppDescription = root.GetAttribute("Description");
+			XmlElement server = (XmlElement)xDoc.SelectSingleNode("/ListnerAppConfig/Server");
+			m_FilterFactoryURL = server.GetAttribute("Protocol") + "://" + server.GetAttribute("HostName") + ":" +
+				server.GetAttribute("RemotePort") + "/" + server.GetAttribute("URI");
+			XmlNodeList filterIds = xDoc.SelectNodes("/ListnerAppConfig/FilterSettings/Filters/FilterID");
+			mFilters = new string[filterIds.Count];
+			for(int i = 0; i < filterIds.Count; i++)
+				mFilters[i] = filterIds[i].InnerText;
+			mbufferSize = ((XmlElement)xDoc.SelectSingleNode("/ListnerAppConfig/FilterSettings")).GetAttribute("BufferSize");
+			Q_SIZE = mbufferSize.Length > 0 ? Convert.ToInt32(mbufferSize) : 1000;
+			m_ErrorReportFile = Path.Combine(mAppBasePath,xDoc.SelectSingleNode("/ListnerAppConfig/LogFileName").InnerText);
 		}
 		#endregion MethodsImplementation
 
@@ -93,8 +134,8 @@ namespace RenriTia.RFID.RFIDAppFactory
 			private    string      m_ErrorReportFile;
 			protected  StreamWriter m_ErrorReport;
 			private    int         Q_SIZE;
-			private    TagQueue    m_Queue;
-			private    DataLossEventHandler m_QdataLossEHandlr;
+			private    Listner.TagQueue    m_Queue;
+			private    Listner.DataLossEventHandler m_QdataLossEHandlr;
 			private    string      m_ClientID;//e.g. Portal Server1-App2
 			private    IRFIDFilter[]m_RFIDFilter;
 			private    bool        m_pollFlag;
@@ -104,87 +145,298 @@ namespace RenriTia.RFID.RFIDAppFactory
 			
 			#region privateMethods
 			#region Initialization
-			/// <summary>
-			/// Always returns false and reads nothing from configStream.
-			/// </summary>
 			private bool InitXDoc(Stream configStream)
 			{
-				return false;
+				ValidateConfigFile(configStream);
+				LoadConfigFile(xDoc);
+				return true;
 			}
 			
+			/// <summary>
+			/// Loads the configuration; it must name the server, a filter and the log file.
+			/// </summary>
 			private void ValidateConfigFile(Stream configStream)
 			{
-			
+				XmlDocument doc = new XmlDocument();
+				doc.Load(configStream);
+				foreach(string path in new string[] {"/ListnerAppConfig/Server","/ListnerAppConfig/FilterSettings/Filters/FilterID","/ListnerAppConfig/LogFileName"})
+				{
+					if(doc.SelectSingleNode(path) == null)
+						throw new ListnerException("The configuration of {0} has no {1}.",mAppID,path);
+				}
+				xDoc = doc;
 			}
 			
 			protected string CurrentDateTime()
 			{
-				return null;
+				DateTime now = DateTime.Now;
+				return "DATE = " + now.Day + "|" + now.Month + "|" + now.Year +
+					"\tTIME = " + now.Hour + ":" + now.Minute + ":" + now.Second + "\t\tTICKS = " + now.Ticks;
 			}
 			
 			private void InitFilter()
 			{
+				if(m_filterFactory == null)
+					m_filterFactory = (IRFIDFilterFactory)Activator.GetObject(typeof(IRFIDFilterFactory),m_FilterFactoryURL);
+				IRFIDFilter[] filters = new IRFIDFilter[mFilters.Length];
+				for(int i = 0; i < mFilters.Length; i++)
+				{
+					filters[i] = m_filterFactory.GetFilter(mFilters[i]);
+					filters[i].AddAggregateEventReceivedHandler(m_EvtHandlr);
+					filters[i].AddPassThroughEventReceivedHandler(m_EvtHandlr);
+				}
+				m_RFIDFilter = filters;
 			}
 			
 			private void RemoveFilterEvtHandler()
 			{
+				if(m_RFIDFilter == null)
+					return;
+				foreach(IRFIDFilter filter in m_RFIDFilter)
+				{
+					try
+					{
+						filter.RemoveAggregateEventReceivedHandler(m_EvtHandlr);
+						filter.RemovePassThroughEventReceivedHandler(m_EvtHandlr);
+					}
+					catch(Exception ex)
+					{
+						AddRecord(mQError,"Could not unregister from the filter. " + ex.Message);
+					}
+				}
+				m_RFIDFilter = null;
 			}
 			
 			private void StartChkStatusThread() 
 			{
+				m_ThreadChkStatus = new Thread(new ThreadStart(ChkStatusFilterFactory));
+				m_ThreadChkStatus.Name = "m_ThreadChkStatus";
+				m_ThreadChkStatus.IsBackground = true;
+				m_ThreadChkStatus.Start();
+			}
+
+			/// <summary>
+			/// Keeps the last LOG_SIZE records of the queue; error records also go to the error report.
+			/// </summary>
+			protected void AddRecord(Queue records,string record)
+			{
+				lock(records)
+				{
+					records.Enqueue(record);
+					if(records.Count > LOG_SIZE)
+						records.Dequeue();
+					if(records == mQError && m_ErrorReport != null)
+					{
+						m_ErrorReport.WriteLine(record);
+						m_ErrorReport.Flush();
+					}
+				}
+			}
+
+			private static string[] TellRecords(Queue records,int recCount)
+			{
+				lock(records)
+				{
+					object[] all = records.ToArray();
+					int count = recCount < 0 || recCount > all.Length ? all.Length : recCount;
+					string[] result = new string[count];
+					Array.Copy(all,all.Length - count,result,0,count);
+					return result;
+				}
 			}
 			#endregion Initialization
 
 			#region RELATED TO WS TAGS
 			/// <summary>
-			/// Always returns null, so callers building output from it must handle null.
+			/// The tags as text: serial, vendor, name, description, the data in hex and the fields
+			/// of the tag's data XML.
 			/// </summary>
-			protected string ParseWsTag(TAGWrapper[] wsTags)
+			protected string ParseWsTag(Listner.TAGWrapper[] wsTags)
 			{
-				return null;
+				StringBuilder sb = new StringBuilder();
+				foreach(Listner.TAGWrapper rfidTag in wsTags)
+				{
+					if(rfidTag.tagSerialNo != null && rfidTag.tagSerialNo.Length > 0)
+						sb.Append("Tag Serial No.\t: " + rfidTag.tagSerialNo + "\r\n");
+					if(rfidTag.vendorName != null && rfidTag.vendorName.Length > 0)
+						sb.Append("Vendor Name\t: " + rfidTag.vendorName + "\r\n");
+					if(rfidTag.tagName != null && rfidTag.tagName.Length > 0)
+						sb.Append("Tag Name\t\t: " + rfidTag.tagName + "\r\n");
+					if(rfidTag.description != null && rfidTag.description.Length > 0)
+						sb.Append("Tag Description\t: " + rfidTag.description + "\r\n");
+					if(rfidTag.tagData != null && rfidTag.tagData.Length > 0)
+					{
+						sb.Append("Tag Data is  -- \r\n");
+						for(int j = 0; j < rfidTag.tagData.Length; j++)
+						{
+							if(j != 0 && j % 16 == 0)
+								sb.Append("\r\n");
+							sb.Append(rfidTag.tagData[j].ToString("X2") + "  ");
+						}
+						sb.Append("\r\n");
+					}
+					if(rfidTag.tagDataXml != null && rfidTag.tagDataXml.Length > 0)
+					{
+						sb.Append("TAG DATA: -\r\n");
+						XPathNodeIterator fields = new XPathDocument(new StringReader(rfidTag.tagDataXml)).CreateNavigator()
+							.Select("/RFIDXFormData/TagDataTemplate/DataElements/DataElement");
+						while(fields.MoveNext())
+							sb.Append("\t\t" + fields.Current.GetAttribute("FieldName","") + " [ " +
+								fields.Current.GetAttribute("FieldDataType","") + " ] : " + fields.Current.GetAttribute("FieldValue","") + "\r\n");
+					}
+					sb.Append("- - - - - - - - - - - - - - - - - - - - - - - -\r\n");
+				}
+				return sb.ToString();
 			}        
 			#endregion RELATED TO WS TAGS
 
 			#region Events
 			private void FilterFactory_OnStateChanged(object sender,StateChangeEventArgs args)
 			{
+				AddRecord(mQLog,"The filter factory's state changed. " + CurrentDateTime());
 			}
 							
+			/// <summary>
+			/// Queues the tags of a filter's aggregate or pass-through event for the fetch thread.
+			/// </summary>
 			private void BaseFilterEventHandler(object sender, RFIDEventArgs args)
 			{
+				RFIDFilterEventArgs evt = args as RFIDFilterEventArgs;
+				RFIDTag[] tags = evt == null || evt.ParamHash == null ? null : evt.ParamHash[RFIDFilterEventArgs.HashKeys.Tags] as RFIDTag[];
+				if(tags == null)
+					return;
+				foreach(RFIDTag tag in tags)
+				{
+					Listner.TAGWrapper tagWrapper = new Listner.TAGWrapper();
+					if(tag.TagData != null && tag.TagData.Length > 0)
+					{
+						tagWrapper.tagData = tag.TagData;
+						tagWrapper.tagDataSizeInBytes = tag.TagData.Length;
+						tagWrapper.PrintedTagData = tag.PrintTagData();
+					}
+					if(tag.TagSN != null && tag.TagSN.Length > 0)
+					{
+						tagWrapper.tagSerialNo = tag.TagSNBytes;
+						tagWrapper.tagSNSizeInBytes = tag.TagSN.Length;
+						if(tag.IsEPCTag)
+							tagWrapper.EPCTagURN = ((EPCTag)tag).EPCTagSN_URN;
+					}
+					tagWrapper.tagDataXml = tag.TagDataXml;
+					tagWrapper.PrintedTagSN = tag.PrintTagSN();
+					tagWrapper.description = tag.Description;
+					tagWrapper.vendorName = tag.VendorName;
+					tagWrapper.tagName = tag.GetType().Name;
+					tagWrapper.filterId = evt.FilterId;
+					tagWrapper.filterName = evt.FilterName;
+					tagWrapper.filterEventID = evt.EventId;
+					tagWrapper.filterEventType = evt.EventType;
+					if(evt.EventType == FilterEvent.PassThroughReceived && evt.ReportSet != null)
+						tagWrapper.reportSet = evt.ReportSet.ToString();
+					tagWrapper.antennaId = tag.AntennaId;
+					tagWrapper.antennaName = tag.AntennaName;
+					tagWrapper.readCount = tag.TagReadCount;
+					tagWrapper.timeStamp = DateTime.Now.ToString();
+					tagWrapper.readerId = tag.ReaderId;
+					tagWrapper.readerName = tag.ReaderName;
+					m_Queue.AddTag(tagWrapper);
+				}
 			}
 		
-			private void QDataLossEvtHandler(TagQueue sender, DataLossEventArgs evt)
+			private void QDataLossEvtHandler(Listner.TagQueue sender, Listner.DataLossEventArgs evt)
 			{
+				AddRecord(mQError,"DataLoss found: the buffer was read slower than it was written. " + CurrentDateTime() +
+					"\r\n" + ParseWsTag(new Listner.TAGWrapper[] {evt.tagOverWritten}));
 			}
 			private void ListnerApp_OnStateChanged(object sender,StateChangeEventArgs args)
 			{
+				AddRecord(mQLog,"State " + m_ElementState + ". " + CurrentDateTime());
 			}
 			#endregion Events
 			
 			#region Fetch Thread
+			/// <summary>
+			/// Hands the queued tags to EvtDataHandler until the application stops; a failure is an
+			/// error record.
+			/// </summary>
 			private void FetchQueInThread() 
 			{
+				while(m_pollFlag)
+				{
+					try
+					{
+						Listner.TagQueue.Status status;
+						Listner.TAGWrapper[] tags = m_Queue.GetTags(m_ClientID,NO_TAG,out status,TIME_OUT);
+						if(tags.Length > 0)
+							EvtDataHandler(tags);
+					}
+					catch(Exception exp)
+					{
+						AddRecord(mQError,"Error in handling the tags. " + CurrentDateTime() + " Error = " + exp.Message);
+					}
+				}
 			}
 			#endregion
 			
+			/// <summary>
+			/// Checks the filters every TIME_OUT milliseconds while connected; when they are back after
+			/// a failure, subscribes to them again.
+			/// </summary>
 			private void ChkStatusFilterFactory()
 			{
+				bool connected = true;
+				try
+				{
+					while(m_ThreadChkStatus == Thread.CurrentThread)
+					{
+						Thread.Sleep(TIME_OUT);
+						string error = null;
+						try
+						{
+							foreach(string filterId in mFilters)
+							{
+								if(!m_filterFactory.GetFilterStatus(filterId))
+									error = "Filter " + filterId + " is disabled.";
+							}
+							if(error == null && !connected)
+							{
+								RemoveFilterEvtHandler();
+								InitFilter();
+								connected = true;
+								AddRecord(mQLog,"[ConnectionStatus CONNECTED] " + CurrentDateTime());
+							}
+						}
+						catch(Exception exs)
+						{
+							error = "Error in connection. [verify connection to server-service]: " + exs.Message;
+						}
+						if(error != null && connected)
+						{
+							connected = false;
+							AddRecord(mQError,"[ConnectionStatus DISCONNECTED] " + CurrentDateTime() + " " + error);
+						}
+					}
+				}
+				catch(ThreadInterruptedException)
+				{
+				}
 			}
 			#endregion privateMethods
 
 			#region StateChangeEventMethodImplementation
 			/// <summary>
-			/// OnStateChanged1, _StateChanged and OnStateChanged all have empty accessors;
-			/// subscribing to any of them has no effect.
+			/// OnStateChanged1 and _StateChanged share one handler list; OnStateChanged has its own.
 			/// </summary>
 			public event StateChangeEventHandler OnStateChanged1
 			{
 				add
 				{
+					lock(OnStateChangedLockObj)
+						m_StateChangeHandler += value;
 				}
 				remove
 				{
+					lock(OnStateChangedLockObj)
+						m_StateChangeHandler -= value;
 				}
 			}
 
@@ -192,9 +444,11 @@ namespace RenriTia.RFID.RFIDAppFactory
 			{
 				add
 				{
+					OnStateChanged1 += value;
 				}
 				remove
 				{
+					OnStateChanged1 -= value;
 				}
 			}
 			#endregion StateChangeEventMethodImplementation
@@ -206,9 +460,13 @@ namespace RenriTia.RFID.RFIDAppFactory
 			{
 				add
 				{
+					lock(OnStateChangedLockObj)
+						m_StateChanged += value;
 				}
 				remove
 				{
+					lock(OnStateChangedLockObj)
+						m_StateChanged -= value;
 				}
 			}
 			#endregion
@@ -219,18 +477,46 @@ namespace RenriTia.RFID.RFIDAppFactory
 
 			private void FireEventStateChanged()
 			{
+				StateChangeEventArgs args = new StateChangeEventArgs();
+				FireEvent(OnStateChangedLockObj,ref m_StateChanged,args);
+				FireEvent(OnStateChangedLockObj,ref m_StateChangeHandler,args);
 			}
 
 			static void StateChangeEventHandlerCallback(IAsyncResult iResult) 
 			{ 
+				try
+				{
+					((StateChangeEventHandler)((AsyncResult)iResult).AsyncDelegate).EndInvoke(iResult);
+				}
+				catch(Exception ex)
+				{
+					m_Log.Warn("A state change handler failed.",ex);
+				}
 			} 
 
 			/// <summary>
-			/// Taking the handler by ref lets a caller pass the field itself; this body is empty,
-			/// so nothing is invoked and lockObj is unused.
+			/// Taking the handler by ref lets a caller pass the field itself; each subscriber is
+			/// called asynchronously, and one that cannot be called is removed.
 			/// </summary>
 			private void FireEvent(object lockObj,ref StateChangeEventHandler handler,StateChangeEventArgs args)
 			{
+				StateChangeEventHandler handlers;
+				lock(lockObj)
+					handlers = handler;
+				if(handlers == null)
+					return;
+				foreach(StateChangeEventHandler subscriber in handlers.GetInvocationList())
+				{
+					try
+					{
+						subscriber.BeginInvoke(this,args,new AsyncCallback(StateChangeEventHandlerCallback),null);
+					}
+					catch(Exception)
+					{
+						lock(lockObj)
+							handler -= subscriber;
+					}
+				}
 			}
 			#endregion
 			#endregion 
@@ -239,57 +525,119 @@ namespace RenriTia.RFID.RFIDAppFactory
 		
 			#region KTElementMethods
 
+			/// <summary>
+			/// Opens the error report.
+			/// </summary>
 			public void Create()
 			{
+				m_ErrorReport = new StreamWriter(m_ErrorReportFile,true);
+				m_ElementState = KTElementStates.Created;
+				FireEventStateChanged();
 			}
 
+			/// <summary>
+			/// Makes the tag queue, the application's client of it and the filter event handler.
+			/// </summary>
 			public void Init()
 			{
+				m_Queue = new Listner.TagQueue(mAppID,Q_SIZE);
+				m_ClientID = m_Queue.AddClient();
+				m_QdataLossEHandlr = new Listner.DataLossEventHandler(QDataLossEvtHandler);
+				m_Queue.RegisterEvent(m_ClientID,m_QdataLossEHandlr);
+				m_EvtHandlr = EventWrapper.Create(new RFIDEventHandler(BaseFilterEventHandler));
+				m_ElementState = KTElementStates.Initialized;
+				FireEventStateChanged();
 			}
 
+			/// <summary>
+			/// Subscribes to the filters and starts the status thread.
+			/// </summary>
 			public void Connect()
 			{
+				InitFilter();
+				StartChkStatusThread();
+				m_ElementState = KTElementStates.Connected;
+				FireEventStateChanged();
 			}
 
 			/// <summary>
 			/// Virtual so that derived listeners can override start-up; unlike the other lifecycle
-			/// methods here, it alone can be replaced.
+			/// methods here, it alone can be replaced. Starts the fetch thread.
 			/// </summary>
 			public virtual void Start()
 			{
+				if(m_ElementState == KTElementStates.Started)
+					return;
+				m_pollFlag = true;
+				m_ThreadAtQue = new Thread(new ThreadStart(FetchQueInThread));
+				m_ThreadAtQue.Name = "m_ThreadAtQue";
+				m_ThreadAtQue.IsBackground = true;
+				m_ThreadAtQue.Start();
+				AddRecord(mQLog,"ListnerState.STARTED: " + CurrentDateTime());
+				m_ElementState = KTElementStates.Started;
+				FireEventStateChanged();
 			}
 
 			public void Stop()
 			{
+				if(m_ElementState != KTElementStates.Started)
+					return;
+				m_pollFlag = false;
+				m_Queue.Abort();
+				m_ThreadAtQue.Join();
+				AddRecord(mQLog,"ListnerState.STOPPED: " + CurrentDateTime());
+				m_ElementState = KTElementStates.Stopped;
+				FireEventStateChanged();
 			}
 
 			public void Disconnect()
 			{
+				Thread chkStatus = m_ThreadChkStatus;
+				m_ThreadChkStatus = null;
+				if(chkStatus != null)
+				{
+					chkStatus.Interrupt();
+					chkStatus.Join();
+				}
+				RemoveFilterEvtHandler();
+				m_ElementState = KTElementStates.Disconnected;
+				FireEventStateChanged();
 			}
 
+			/// <summary>
+			/// Saves the configuration under the base path.
+			/// </summary>
 			public void Save()
 			{
+				xDoc.Save(mConfigFileName);
 			}
 
 			public void Close()
 			{
-
+				if(m_ElementState == KTElementStates.Closed)
+					return;
+				Stop();
+				Disconnect();
+				CloseInfo();
+				if(m_Queue != null)
+					m_Queue.RemoveClient(m_ClientID);
+				if(m_ErrorReport != null)
+					m_ErrorReport.Close();
+				m_ErrorReport = null;
+				m_ElementState = KTElementStates.Closed;
+				FireEventStateChanged();
 			}
 			#endregion KTELEMENTMethods            
 
 			#region KTElementProperties
-			/// <summary>
-			/// Each read yields a new default KTElementStates, so state changes are never
-			/// observable.
-			/// </summary>
 			public KTElementStates State
 			{
-				get{return new KTElementStates();}
+				get{return m_ElementState;}
 			}
 		
 			public string[] ClassNames
 			{
-				get{return null;}
+				get{return new string[] {GetType().FullName};}
 			}
 			#endregion KTELEMENTProperties
 			#endregion KTElementImplementation
@@ -297,23 +645,22 @@ namespace RenriTia.RFID.RFIDAppFactory
 			#region Properties Implementation
 			public string[] TellErrorRecords(int recCount)
 			{
-				return null;
+				return TellRecords(mQError,recCount);
 			}
         
 			/// <summary>
-			/// recCount is ignored and null is always returned; mQLog and mQError are never read
-			/// here.
+			/// The last recCount records, oldest first; a negative count gives all of them.
 			/// </summary>
 			public string[] TellLogRecords(int recCount)
 			{
-				return null;
+				return TellRecords(mQLog,recCount);
 			}
         
 			public  String AppConfigFile
 			{
 				get
 				{
-					return null;
+					return mConfigFileName;
 				}
 			}
         
@@ -321,7 +668,7 @@ namespace RenriTia.RFID.RFIDAppFactory
 			{
 				get
 				{
-					return null;
+					return mAppID;
 				}
 			}
         
@@ -329,7 +676,7 @@ namespace RenriTia.RFID.RFIDAppFactory
 			{
 				get
 				{
-					return null;
+					return mAppNAME;
 				}
 			}
 
@@ -337,44 +684,48 @@ namespace RenriTia.RFID.RFIDAppFactory
 			{
 				get
 				{
-					return null;
+					return mAppDescription;
 				}
 				set
 				{
+					mAppDescription = value;
+					xDoc.DocumentElement.SetAttribute("Description",value);
+					Save();
 				}
 			}
 
+			/// <summary>
+			/// The listener's class name, which the factory creates it by.
+			/// </summary>
 			public string AppCategory
 			{
-				get{return null;}
+				get{return mAppCATEGORY;}
 			}
 
 			public string[] FilterIds
 			{
 				get
 				{
-					return null;
+					return mFilters;
 				}
 			}
 
-			/// <summary>
-			/// The setter discards the value and the getter always returns null.
-			/// </summary>
 			public string BasePath
 			{
 				get
 				{
-					return null;
+					return mAppBasePath;
 				}
 				set
 				{
+					mAppBasePath = value;
 				}
 			}
 
 			#endregion
 			#region PrivateFields
-			protected Queue        mQLog;
-			protected Queue     mQError;
+			protected Queue        mQLog = new Queue();
+			protected Queue     mQError = new Queue();
 			private   string    mAppID;
 			private   string    mAppNAME;
 			private   string    mAppCATEGORY;
@@ -383,11 +734,7 @@ namespace RenriTia.RFID.RFIDAppFactory
 			private   string[]  mFilters;
 			private   KTElementStates  m_ElementState;
 			
-			/// <summary>
-			/// This lock object is never assigned, so locking on it as declared would throw
-			/// ArgumentNullException.
-			/// </summary>
-			private object OnStateChangedLockObj;
+			private object OnStateChangedLockObj = new object();
 			#endregion PrivateFields    
 		#endregion Methods
 	}

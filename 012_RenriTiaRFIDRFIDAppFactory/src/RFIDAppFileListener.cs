@@ -1,22 +1,24 @@
+using System;
 using System.IO;
 using System.Xml;
 using RenriTia.Core.Logger;
 using RenriTia.RFID.KTRFIDApp;
+using Listner = RenriTia.Application.ListnerApplication;
 
 namespace RenriTia.RFID.RFIDAppFactory
 {
 	/// <summary>
-	/// File-writing listener; its constructors pass nulls to the base, so filterFactory, appId,
-	/// configStream and configBasePath are all discarded.
+	/// File-writing listener: the tags go as text to the file that its configuration names
+	/// (FileListnerSettings Location), which starts over once it has reached Size bytes.
 	/// </summary>
 	public class RFIDAppFileListener : RenriTia.RFID.RFIDAppFactory.RFIDAppBaseListener
 	{
 		#region Constructors
-		public RFIDAppFileListener(IRFIDFilterFactory filterFactory,string appId,string configBasePath) : base(null,null,null)
+		public RFIDAppFileListener(IRFIDFilterFactory filterFactory,string appId,string configBasePath) : base(filterFactory,appId,configBasePath)
 		{
 		}
 
-		public RFIDAppFileListener(IRFIDFilterFactory filterFactory,string appId,Stream configStream, string configBasePath) : base(null,null,null)
+		public RFIDAppFileListener(IRFIDFilterFactory filterFactory,string appId,Stream configStream, string configBasePath) : base(filterFactory,appId,configStream,configBasePath)
 		{
 			
 		}
@@ -24,32 +26,72 @@ namespace RenriTia.RFID.RFIDAppFactory
 
 		#region Methods
 		/// <summary>
-		/// Empty body, so the output file is never truncated whatever mFileSize holds.
+		/// Starts the file over once it has reached mFileSize bytes (0: no limit).
 		/// </summary>
 		private void CheckToTruncateFile()
 		{
+			if(mFileSize > 0 && m_StrWriter.BaseStream.Length >= mFileSize)
+			{
+				m_StrWriter.Close();
+				m_StrWriter = new StreamWriter(m_FileLocation,false);
+			}
 		}
 
+		/// <summary>
+		/// Closes the file; the new configuration opens its own.
+		/// </summary>
 		public override void SetFilterConfiguration(Stream configStream)
 		{
+			lock(this)
+			{
+				CloseInfo();
+				base.SetFilterConfiguration(configStream);
+			}
 		}
 
 		public override void LoadConfigFile(XmlDocument xDoc)
 		{
-
+			base.LoadConfigFile(xDoc);
+			XmlElement settings = (XmlElement)xDoc.SelectSingleNode("/ListnerAppConfig/FileListnerSettings");
+			if(settings == null)
+				throw new FileListnerException("The configuration of {0} has no FileListnerSettings.",AppId);
+			m_FileLocation = Path.Combine(BasePath,settings.GetAttribute("Location"));
+			mFileSize = settings.GetAttribute("Size").Length > 0 ? Convert.ToUInt32(settings.GetAttribute("Size")) : 0;
+			m_StrWriter = new StreamWriter(m_FileLocation,true);
 		}
 
 		/// <summary>
-		/// Overrides the base tag handler but also does nothing, so tags are never written to
-		/// m_StrWriter.
+		/// Writes the tags to the file.
 		/// </summary>
-		public override void EvtDataHandler(TAGWrapper[] wsTags)
+		public override void EvtDataHandler(Listner.TAGWrapper[] wsTags)
 		{
+			lock(this)
+			{
+				try
+				{
+					m_strData = ParseWsTag(wsTags);
+					CheckToTruncateFile();
+					m_StrWriter.WriteLine(CurrentDateTime());
+					m_StrWriter.Write(m_strData);
+					m_StrWriter.Flush();
+				}
+				catch(Exception ex)
+				{
+					throw new FileListnerException("Could not write to " + m_FileLocation + ". " + ex.Message,ex);
+				}
+			}
+			base.EvtDataHandler(wsTags);
 		}
 		
 		public override void CloseInfo()
 		{
-
+			lock(this)
+			{
+				if(m_StrWriter != null)
+					m_StrWriter.Close();
+				m_StrWriter = null;
+			}
+			base.CloseInfo();
 		}
 		#endregion Methods
 
@@ -57,7 +99,7 @@ namespace RenriTia.RFID.RFIDAppFactory
 		private string m_FileLocation;
 		private StreamWriter m_StrWriter;
 		private      uint         mFileSize;
-		private static readonly ITraceLog m_Log;
+		private static readonly ITraceLog m_Log = TraceLogManager.GetLogger(typeof(RFIDAppFileListener));
 		#endregion FileSpecificProperties
 	}
 }

@@ -18,14 +18,10 @@ namespace RenriTia.RFID.RFIDAppFactory
 		{
 			public bool isStateChanged;
 			public KTElementStates elementState;
-			/// <summary>
-			/// The argument is not stored, so a new entry always starts unchanged with the default
-			/// state.
-			/// </summary>
 			public AppStateInfo( KTElementStates elementState )
 			{
 				this.isStateChanged = false;
-				this.elementState = default(KTElementStates);
+				this.elementState = elementState;
 			}
 		}
 		/// <summary>
@@ -33,14 +29,29 @@ namespace RenriTia.RFID.RFIDAppFactory
 		/// </summary>
 		public StateChangeWatcher()
 		{
+			appStateHash = new Hashtable();
 		}
 		
+		/// <summary>
+		/// Stores the application's state and marks it changed when it differs from the last one
+		/// (a new application counts as changed).
+		/// </summary>
 		public void SetAppState( string appId, KTElementStates elementState )
 		{
+			object lastState = appStateHash[appId];
+			if( lastState != null && ((AppStateInfo)lastState).elementState == elementState )
+			{
+				return;
+			}
+			AppStateInfo appState = new AppStateInfo( elementState );
+			appState.isStateChanged = true;
+			appStateHash[appId] = appState;
+			isStateChanged = true;
 		}
 
 		public void RemoveApp( string appId )
 		{
+			appStateHash.Remove( appId );
 		}
 		
 		/// <summary>
@@ -66,8 +77,8 @@ namespace RenriTia.RFID.RFIDAppFactory
 			// a new hashtable object
 			changedAppsHash = new Hashtable();
 			// Enumerator object to get the present information of the
-			// applications.
-			IDictionaryEnumerator enumerator = appStateHash.GetEnumerator();
+			// applications; it runs over a copy, as the loop writes to the table.
+			IDictionaryEnumerator enumerator = ((Hashtable)appStateHash.Clone()).GetEnumerator();
 			
 			// while elements are exist in the hash table.
 			while( enumerator.MoveNext() )

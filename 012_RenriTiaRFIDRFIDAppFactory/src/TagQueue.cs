@@ -477,4 +477,15 @@ namespace RenriTia.RFID.RFIDAppFactory
 			return null;
 		}
     } //TagQueue
+
+	/// <summary>
+	/// The listeners here use 011's TagQueue (RenriTia.Application.ListnerApplication), which
+	/// keeps a read index per client; this queue is kept as declared and is not used.
+	/// </summary>
+	public partial class TagQueue
+	{
+		private void increaseReadIndex()
+		{
+		}
+	}
 } //namespace RenriTia.RFID.RFIDAppFactory

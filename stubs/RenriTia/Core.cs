@@ -86,7 +86,8 @@ namespace RenriTia.Core.KTElement
 {
 	using RenriTia.Core.RemoteComponent;
 
-	public enum KTElementStates { Created, Initialized, Connected, Started, Stopped, Disconnected, Closed }
+	/// <summary>The element's life cycle; AppInfo.State carries the number, where 2 is a started element.</summary>
+	public enum KTElementStates { Created = 0, Initialized = 1, Started = 2, Stopped = 3, Connected = 4, Disconnected = 5, Closed = 6 }
 
 	public interface IKTElement
 	{
