@@ -95,7 +95,7 @@ namespace RFIDAppFactory.Tests
 				return new StreamReader(stream).ReadToEnd();
 		}
 
-		/// <summary>Reads what the client sends until the text holds all the strings.</summary>
+		/// <summary>Reads what the client sends until the text holds all the strings and ends with a whole element.</summary>
 		private static string Receive(TcpListener listener, params string[] expected)
 		{
 			using (TcpClient client = listener.AcceptTcpClient())
@@ -103,7 +103,7 @@ namespace RFIDAppFactory.Tests
 				client.ReceiveTimeout = 20000;
 				StringBuilder received = new StringBuilder();
 				byte[] buffer = new byte[4096];
-				while (Array.Exists(expected, s => !received.ToString().Contains(s)))
+				while (Array.Exists(expected, s => !received.ToString().Contains(s)) || !received.ToString().EndsWith("</RFIDEvent>"))
 				{
 					int count = client.GetStream().Read(buffer, 0, buffer.Length);
 					if (count == 0)
@@ -141,9 +141,9 @@ namespace RFIDAppFactory.Tests
 				StartFactory().GetOrCreateApp("Gate2", "RFIDAppTCPSocketListener",
 					Config("Gate2", TCPSettings(((IPEndPoint)host.LocalEndpoint).Port, 512)));
 
-				string received = Receive(host, "SerialNo=\"" + serial + "\"");
+				// The tag's first event may be the aggregate one (the tags at the reader changed).
 				XmlDocument xDoc = new XmlDocument();
-				xDoc.LoadXml("<Received>" + received.Substring(0, received.LastIndexOf("</RFIDEvent>") + 12) + "</Received>");
+				xDoc.LoadXml("<Received>" + Receive(host, "SerialNo=\"" + serial + "\"", "PassThroughReceived") + "</Received>");
 				XmlElement tag = (XmlElement)xDoc.SelectSingleNode("//RFIDEvent[@EventType='PassThroughReceived']/Tag[@SerialNo='" + serial + "']");
 				Assert.NotNull(tag);
 				Assert.Equal("DockDoor", ((XmlElement)tag.ParentNode).GetAttribute("FilterId"));
@@ -287,7 +287,7 @@ namespace RFIDAppFactory.Tests
 				app.EvtDataHandler(new[] { Tag("01", "e1", FilterEvent.PassThroughReceived), Tag("02", "e2", FilterEvent.AggregateReceived),
 					Tag("03", "e1", FilterEvent.PassThroughReceived) });
 				XmlDocument xDoc = new XmlDocument();
-				xDoc.LoadXml("<Received>" + Receive(host, "SerialNo=\"01\"", "SerialNo=\"02\"", "SerialNo=\"03\"", "</RFIDEvent><RFIDEvent", "</RFIDEvent>") + "</Received>");
+				xDoc.LoadXml("<Received>" + Receive(host, "SerialNo=\"01\"", "SerialNo=\"02\"", "SerialNo=\"03\"", "</RFIDEvent><RFIDEvent") + "</Received>");
 				XmlNodeList events = xDoc.SelectNodes("/Received/RFIDEvent");
 				Assert.Equal(2, events.Count);
 				Assert.NotEqual(((XmlElement)events[0]).GetAttribute("SequenceNo"), ((XmlElement)events[1]).GetAttribute("SequenceNo"));
