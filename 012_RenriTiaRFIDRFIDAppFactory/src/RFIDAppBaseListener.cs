@@ -482,7 +482,7 @@ namespace RenriTia.RFID.RFIDAppFactory
 				FireEvent(OnStateChangedLockObj,ref m_StateChangeHandler,args);
 			}
 
-			static void StateChangeEventHandlerCallback(IAsyncResult iResult) 
+			internal static void StateChangeEventHandlerCallback(IAsyncResult iResult) 
 			{ 
 				try
 				{
@@ -495,10 +495,18 @@ namespace RenriTia.RFID.RFIDAppFactory
 			} 
 
 			/// <summary>
-			/// Taking the handler by ref lets a caller pass the field itself; each subscriber is
-			/// called asynchronously, and one that cannot be called is removed.
+			/// Taking the handler by ref lets a caller pass the field itself.
 			/// </summary>
 			private void FireEvent(object lockObj,ref StateChangeEventHandler handler,StateChangeEventArgs args)
+			{
+				FireEvent(this,lockObj,ref handler,args,new AsyncCallback(StateChangeEventHandlerCallback));
+			}
+
+			/// <summary>
+			/// Calls each subscriber asynchronously, with callback at its end; one that cannot be
+			/// called is removed. The factory's events go through here too.
+			/// </summary>
+			internal static void FireEvent(object sender,object lockObj,ref StateChangeEventHandler handler,StateChangeEventArgs args,AsyncCallback callback)
 			{
 				StateChangeEventHandler handlers;
 				lock(lockObj)
@@ -509,7 +517,7 @@ namespace RenriTia.RFID.RFIDAppFactory
 				{
 					try
 					{
-						subscriber.BeginInvoke(this,args,new AsyncCallback(StateChangeEventHandlerCallback),null);
+						subscriber.BeginInvoke(sender,args,callback,null);
 					}
 					catch(Exception)
 					{

@@ -2,7 +2,6 @@ using System;
 using System.IO;
 using System.Xml;
 using System.Reflection;
-using System.Runtime.Remoting.Messaging;
 using RenriTia.Core.Logger;
 using System.Threading;
 using System.Collections;
@@ -236,38 +235,16 @@ namespace RenriTia.RFID.RFIDAppFactory
 
 		static void StateChangeEventHandlerCallback(IAsyncResult iResult) 
 		{ 
-			try
-			{
-				((StateChangeEventHandler)((AsyncResult)iResult).AsyncDelegate).EndInvoke(iResult);
-			}
-			catch(Exception ex)
-			{
-				m_Log.Warn("A state change handler failed.",ex);
-			}
+			RFIDAppBaseListener.StateChangeEventHandlerCallback(iResult);
 		} 
 
 		/// <summary>
-		/// Calls each subscriber asynchronously; one that cannot be called is removed.
+		/// Calls each subscriber asynchronously, as the applications do; one that cannot be called
+		/// is removed.
 		/// </summary>
 		private void FireEvent(object lockObj,ref StateChangeEventHandler handler,StateChangeEventArgs args)
 		{
-			StateChangeEventHandler handlers;
-			lock(lockObj)
-				handlers = handler;
-			if(handlers == null)
-				return;
-			foreach(StateChangeEventHandler subscriber in handlers.GetInvocationList())
-			{
-				try
-				{
-					subscriber.BeginInvoke(this,args,new AsyncCallback(StateChangeEventHandlerCallback),null);
-				}
-				catch(Exception)
-				{
-					lock(lockObj)
-						handler -= subscriber;
-				}
-			}
+			RFIDAppBaseListener.FireEvent(this,lockObj,ref handler,args,new AsyncCallback(StateChangeEventHandlerCallback));
 		}
 		#endregion
 		#endregion
