@@ -120,15 +120,15 @@ namespace RenriTia.RFID.RFIDAppFactory
 		{
 			lock(evtHandleLock)
 			{
+				string statusMsg;
+				if(!isTCPClientConnected && !connectTCP(out statusMsg))
+				{
+					writeStatusFile(statusMsg);
+					return;
+				}
 				foreach(ArrayList eventTags in eventWiseTags(wsTags).Values)
 				{
 					Stream xml = generateXML((Listner.TAGWrapper[])eventTags.ToArray(typeof(Listner.TAGWrapper)));
-					string statusMsg;
-					if(!isTCPClientConnected && !connectTCP(out statusMsg))
-					{
-						writeStatusFile(statusMsg);
-						return;
-					}
 					try
 					{
 						byte[] packet = new byte[m_PacketSize > 0 ? m_PacketSize : (int)xml.Length];
