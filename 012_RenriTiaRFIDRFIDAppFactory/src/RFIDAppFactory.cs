@@ -382,10 +382,11 @@ namespace RenriTia.RFID.RFIDAppFactory
 		{
 			lock(m_AppHashLockObject)
 			{
-				foreach(IKTElement app in m_AppHash.Values)
-					app.Close();
-				foreach(string appId in GetRFIDApps())
-					m_StateChangeWatcher.RemoveApp(appId);
+				foreach(DictionaryEntry app in m_AppHash)
+				{
+					((IKTElement)app.Value).Close();
+					m_StateChangeWatcher.RemoveApp((string)app.Key);
+				}
 				m_AppHash.Clear();
 				m_AppInfoHash.Clear();
 			}
