@@ -190,6 +190,11 @@ Public Class MainForm
     End Sub
 
     Private Sub DisplayEventData(ByVal str As String)
+        ' Events come on the server's callback thread; the pane is written on the window's own.
+        If InvokeRequired Then
+            BeginInvoke(New LocalEventHandler(AddressOf DisplayEventData), str)
+            Return
+        End If
         Try
             ResultOutput((str))
         Catch ex As Exception
@@ -636,7 +641,8 @@ Public Class MainForm
     End Sub
 
     Private Sub mnuCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCopy.Click
-        txtOutput.SelectAll()
+        ' Under Mono the first SelectAll of a pane that ends in a new line selects nothing.
+        txtOutput.Select(0, txtOutput.TextLength)
         txtOutput.Copy()
     End Sub
 

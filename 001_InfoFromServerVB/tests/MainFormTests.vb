@@ -61,6 +61,25 @@ Public Class MainFormTests
         Assert.Contains("ErrorCode : NoTag", form.txtOutput.Text)
     End Sub
 
+    <Fact>
+    Public Sub TagsReadContinuouslyAreWrittenOnTheWindowsThreadAndCopied()
+        Dim writers As New HashSet(Of Integer)
+        AddHandler form.txtOutput.TextChanged, Sub() writers.Add(Threading.Thread.CurrentThread.ManagedThreadId)
+        TagField.Place()
+        Execute("READER00003", "Continuous Read")
+        For Each serial As String In {"E0070000A1B2C311", "E0070000A1B2C312", "E0070000A1B2C313"}
+            TagField.Place(serial & " EMSLRP READER00003")
+            Dim shown As String = "A1 B2 C3 " & serial.Substring(14)
+            Assert.True(WaitFor(Function() form.txtOutput.Text.Contains(shown)), form.txtOutput.Text)
+        Next
+        ' The program refuses Stop Continuous Read for EMS readers, so the test stops it at the server.
+        RenriTia.RFID.RFIDUtilsReader.GetReaderObjectByReaderId("READER00003").Execute(RenriTia.RFID.RFIDCommandOpCode.StopContinuousRead, Nothing, Nothing)
+        Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, writers)
+
+        form.mnuCopy.PerformClick()
+        Assert.Equal(form.txtOutput.Text, Clipboard.GetText())
+    End Sub
+
     <Theory>
     <InlineData("Read Tag Data", "900|8|3000", "For StartAddress" & vbCrLf & "Enter a value between 0 and 735")>
     <InlineData("Write Tag Data", "0|3|0x41 0x42|3000", "Enter 3 bytes.")>

@@ -146,6 +146,11 @@ Public Class FrmMain
     End Sub
 
     Private Sub DisplayEventData(ByVal str As String)
+        ' Events come on the server's callback thread; the pane is written on the window's own.
+        If InvokeRequired Then
+            BeginInvoke(New FilterUtilities.LocalEventHandler(AddressOf DisplayEventData), str)
+            Return
+        End If
         Try
             ResultOutput(str)
         Catch ex As Exception

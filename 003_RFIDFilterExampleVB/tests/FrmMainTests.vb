@@ -24,7 +24,9 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub ASelectedFilterShowsItsEventsAsTheyArrive()
+    Public Sub ASelectedFilterShowsItsEventsAsTheyArriveWrittenOnTheWindowsThread()
+        Dim writers As New HashSet(Of Integer)
+        AddHandler form.rtxtOutput.TextChanged, Sub() writers.Add(Threading.Thread.CurrentThread.ManagedThreadId)
         form.tvwMain.SelectedNode = form.tvwMain.Nodes(0).Nodes(0)
         Assert.Contains("Selected Filter = DockDoor", form.rtxtOutput.Text)
         Assert.True(WaitFor(Function() form.rtxtOutput.Text.Contains("[READER00001] Response received")), form.rtxtOutput.Text)
@@ -33,6 +35,7 @@ Public Class FrmMainTests
         ' Taking the tag away changes the tags at the reader: an aggregate event.
         TagField.Place()
         Assert.True(WaitFor(Function() form.rtxtOutput.Text.Contains("Tags Changed")), form.rtxtOutput.Text)
+        Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, writers)
 
         form.mnuClearAll.PerformClick()
         Assert.Equal("", form.rtxtOutput.Text)

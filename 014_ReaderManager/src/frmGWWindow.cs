@@ -272,6 +272,12 @@ namespace ReaderManager
 		/// <param name="args">RFID Event</param>
 		private void HandlerOne(RenriTia.RFID.RFIDReaderEventArgs args)
 		{
+			// Events come on the server's callback thread; they go on on the window's own.
+			if (this.InvokeRequired)
+			{
+				this.BeginInvoke(new GateWay.LocalEventHandler(this.HandlerOne), args);
+				return;
+			}
 			// Every path ends in DisplayEventData, so an empty string is shown when args is null
 			// or carries neither parameters nor an exception.
 			try

@@ -489,6 +489,12 @@ namespace ReaderManager
         #endregion
         private void HandlerOne(RFIDReaderEventArgs args)
         {
+            // Events come on the server's callback thread; they go on on the window's own.
+            if (InvokeRequired)
+            {
+                BeginInvoke(new ReaderNode.LocalEventHandler(HandlerOne), args);
+                return;
+            }
             try
             {
                 string s = string.Empty;

@@ -1,8 +1,10 @@
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Text;
+using System.Threading;
 using System.Windows.Forms;
 using System.Xml;
 using RenriTia.RFID;
@@ -190,6 +192,24 @@ namespace ReaderManager.Tests
 			Assert.True(Screen.WaitFor(() => output.Text.Contains("No tag in the field of reader READER00001")), output.Text);
 		}
 
+		[Fact]
+		public void AReaderWindowWritesTheTagsReadContinuouslyOnItsOwnThread()
+		{
+			Field("");
+			RichTextBox output;
+			Action<string, string[]> proceed = OpenReaderWindow(out output);
+			HashSet<int> writers = new HashSet<int>();
+			output.TextChanged += (sender, e) => writers.Add(Thread.CurrentThread.ManagedThreadId);
+			proceed("Continuous Read", new string[0]);
+			foreach (string serial in new[] { "E0070000ABCD0021", "E0070000ABCD0022", "E0070000ABCD0023" })
+			{
+				Field("<Tag serial=\"" + serial + "\" type=\"EMSLRP\" reader=\"READER00001\" />");
+				Assert.True(Screen.WaitFor(() => output.Text.Contains("AB CD 00 " + serial.Substring(14))), output.Text);
+			}
+			proceed("Stop Continuous Read", new string[0]);
+			Assert.Equal(new[] { Thread.CurrentThread.ManagedThreadId }, writers);
+		}
+
 		[Theory]
 		[InlineData("Read Tag Data", "900|6|3000", "For StartAddress\r\nEnter a value between 0 and 735\r\n")]
 		[InlineData("Write Tag Data", "0|3|0x41 0x42|3000", "Enter 3 bytes.\r\n")]
@@ -203,14 +223,17 @@ namespace ReaderManager.Tests
 		}
 
 		[Fact]
-		public void AGatewayWindowShowsTheTagsReadAtItsNodes()
+		public void AGatewayWindowShowsTheTagsReadAtItsNodesWrittenOnItsOwnThread()
 		{
 			Field("");
 			Tree.SelectedNode = Node("READER00010");
 			Screen.Menu(main, "mnuOpenWindow");
 			RichTextBox output = Screen.Get<RichTextBox>(main.MdiChildren.OfType<frmGWWindow>().Single(), "rtxOutput");
+			HashSet<int> writers = new HashSet<int>();
+			output.TextChanged += (sender, e) => writers.Add(Thread.CurrentThread.ManagedThreadId);
 			Field("<Tag serial=\"0A0B0C14\" type=\"EMSHMS\" reader=\"READER00011\" />");
 			Assert.True(Screen.WaitFor(() => output.Text.Contains("0A 0B 0C 14")), output.Text);
+			Assert.Equal(new[] { Thread.CurrentThread.ManagedThreadId }, writers);
 		}
 
 		[Fact]
