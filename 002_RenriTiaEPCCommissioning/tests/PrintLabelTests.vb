@@ -48,7 +48,7 @@ Public Class PrintLabelTests
     End Function
 
     <Fact>
-    Public Sub LabelsAreCommissionedOntoTheTagInFrontOfTheReaderAndStored()
+    Public Sub LabelsAreCommissionedOntoTheTagInFrontOfTheReaderAndStoredWithSerialsCountingOnAcrossRuns()
         TagField.Place("E0070000A1B2C305 EMSLRP READER00001")
         Dim po As String = Unique("PO")
         Dim details As PrintIndividualLabel = StartPrinting(po)
@@ -77,6 +77,12 @@ Public Class PrintLabelTests
         Assert.Equal("Unable to write to Tag", boxes.Last)
         Assert.False(label2.IsDisposed)
         Assert.Equal(1, CInt(Scalar("SELECT COUNT(*) FROM Label_Item WHERE PO = @p0", po)))
+
+        ' Another print run in the same session goes on from the serials used (label 2 took 102).
+        TagField.Place("E0070000A1B2C305 EMSLRP READER00001")
+        Dim label3 As ViewLabel = Preview(StartPrinting(Unique("PO")), "1")
+        Click(label3, "cmdContinue")
+        Assert.Equal(1000000103L, Bits(TagMemory(), 38, 34))
     End Sub
 
     <Fact>

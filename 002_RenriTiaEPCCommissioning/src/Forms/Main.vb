@@ -15,7 +15,8 @@ Namespace Forms
         End Sub
 
         Private Sub Main_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-
+            ' Once per run, so that the serials go on counting across print runs.
+            Common.InitializeSerialReference()
         End Sub
 
         Private Sub mnuVwSTAddr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuVwSTAddr.Click

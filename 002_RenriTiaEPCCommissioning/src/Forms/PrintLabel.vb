@@ -63,7 +63,6 @@ Partial Public Class PrintLabel
             Common.ProductName = tradeItem("Name").ToString()
             Common.ProductDescription = tradeItem("Desc").ToString()
             Common.InitializeCurrentLabel()
-            Common.InitializeSerialReference()
             Dim details As New PrintIndividualLabel
             details.MdiParent = Me.MdiParent
             details.Show()
