@@ -178,7 +178,7 @@ Namespace Forms
         '
         'cmdReset
         '
-        Me.cmdReset.Location = New System.Drawing.Point(352, 512)
+        Me.cmdReset.Location = New System.Drawing.Point(352, 712)
         Me.cmdReset.Name = "cmdReset"
         Me.cmdReset.Size = New System.Drawing.Size(288, 72)
         Me.cmdReset.TabIndex = 7
@@ -225,7 +225,7 @@ Namespace Forms
         '
         'cmdExit
         '
-        Me.cmdExit.Location = New System.Drawing.Point(248, 512)
+        Me.cmdExit.Location = New System.Drawing.Point(248, 712)
         Me.cmdExit.Name = "cmdExit"
         Me.cmdExit.Size = New System.Drawing.Size(88, 72)
         Me.cmdExit.TabIndex = 9
@@ -327,7 +327,7 @@ Namespace Forms
         Me.gbxReader4.Controls.Add(Me.Label6)
         Me.gbxReader4.Controls.Add(Me.lblR4CurrentDet)
         Me.gbxReader4.Controls.Add(Me.lvwReader4)
-        Me.gbxReader4.Location = New System.Drawing.Point(528, 248)
+        Me.gbxReader4.Location = New System.Drawing.Point(48, 480)
         Me.gbxReader4.Name = "gbxReader4"
         Me.gbxReader4.Size = New System.Drawing.Size(392, 208)
         Me.gbxReader4.TabIndex = 13
@@ -399,7 +399,7 @@ Namespace Forms
         'FrmReaderManager
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
-        Me.ClientSize = New System.Drawing.Size(976, 685)
+        Me.ClientSize = New System.Drawing.Size(976, 800)
         Me.ControlBox = False
         Me.Controls.Add(Me.gbxReader4)
         Me.Controls.Add(Me.gbxReader3)
