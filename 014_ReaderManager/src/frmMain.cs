@@ -764,6 +764,7 @@ namespace ReaderManager
 								{
 									ReaderNode r = GlobalParam.nodeArray.AddNewNode();
 									SetReaderParam(r,myReader);
+									r.Parent = g.Reader;
 									AddtoTree(r.ReaderName,r.ReaderID,myNode.InnerXml);
 									if(!GlobalParam.objHashReader.ContainsKey(r.ReaderID))
 										GlobalParam.objHashReader.Add(r.ReaderID,r);
@@ -790,11 +791,13 @@ namespace ReaderManager
 
 		private void AddReadersFromFactory()
 		{
-			// The tree is emptied before rebuilding, but nodeArray and gwArray are not, so a
-			// refresh appends to them again.
+			// The tree, nodeArray and gwArray are emptied before rebuilding, so a refresh holds
+			// each of the server's readers once.
 			tvwReaders.BeginUpdate();
 			tvwReaders.Nodes.Clear();
 			tvwReaders.EndUpdate();
+			GlobalParam.nodeArray.RemoveAll();
+			GlobalParam.gwArray.RemoveAll();
 			if(!CreateLocalReaderFactory())
 				return;
 			stbStatus.Panels[0].Text="Adding Readers and Building Tree...";

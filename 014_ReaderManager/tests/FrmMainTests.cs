@@ -237,11 +237,38 @@ namespace ReaderManager.Tests
 		}
 
 		[Fact]
-		public void ClearRemovesEveryReaderFromTheServerAndTheTree()
+		public void AfterRefreshADeletedGatewayIsRefusedForANewNode()
+		{
+			string gateway = Add<frmGatewayParam>("mnuEMSGW", d =>
+			{
+				d.txtParamValue1.Text = "127.0.0.5";
+				Screen.Get<TextBox>(d, "txtParamValue2").Text = "2101";
+			});
+			Screen.Menu(main, "mnuRefresh");
+			Tree.SelectedNode = Node(gateway);
+			Screen.Menu(main, "mnuDeleteReader");
+			string status = null;
+			screen.OnDialog<frmNodeParam>(d =>
+			{
+				d.txtParamValue1.Text = gateway;
+				Screen.Get<TextBox>(d, "txtParamValue2").Text = "2";
+				Screen.Click(d, "butOK");
+				status = Screen.Get<StatusBarPanel>(d, "sbpDesc").Text;
+				d.Close();
+			});
+			Tree.SelectedNode = Node("READER00010");
+			Screen.Menu(main, "mnuEMS485");
+			Assert.Equal("Please enter a valid gateway ID!", status);
+		}
+
+		[Fact]
+		public void ClearRemovesEveryReaderFromTheServerAndTheTreeAlsoAfterAGatewayWasDeleted()
 		{
 			string[] before = ServerReaders;
 			try
 			{
+				Tree.SelectedNode = Node("READER00010");
+				Screen.Menu(main, "mnuDeleteReader");
 				Screen.Menu(main, "mnuDeleteAll");
 				Assert.Empty(ServerReaders);
 				Screen.Menu(main, "mnuRefresh");
