@@ -71,12 +71,14 @@ namespace RenriTia.RFID.RFIDAppFactory
 		#region MethodsImplementation
 		/// <summary>
 		/// Replaces the configuration: the filters are subscribed to again and the file is saved.
+		/// An incomplete configuration is refused before the old one is let go.
 		/// </summary>
 		public virtual void SetFilterConfiguration(Stream configStream)
 		{
 			bool connected = m_RFIDFilter != null;
+			ValidateConfigFile(configStream);
 			RemoveFilterEvtHandler();
-			InitXDoc(configStream);
+			LoadConfigFile(xDoc);
 			Save();
 			if(connected)
 				InitFilter();
@@ -297,13 +299,14 @@ namespace RenriTia.RFID.RFIDAppFactory
 			}
 							
 			/// <summary>
-			/// Queues the tags of a filter's aggregate or pass-through event for the fetch thread.
+			/// Queues the tags of a filter's aggregate or pass-through event for the fetch thread,
+			/// while the application is started.
 			/// </summary>
 			private void BaseFilterEventHandler(object sender, RFIDEventArgs args)
 			{
 				RFIDFilterEventArgs evt = args as RFIDFilterEventArgs;
 				RFIDTag[] tags = evt == null || evt.ParamHash == null ? null : evt.ParamHash[RFIDFilterEventArgs.HashKeys.Tags] as RFIDTag[];
-				if(tags == null)
+				if(tags == null || m_ElementState != KTElementStates.Started)
 					return;
 				foreach(RFIDTag tag in tags)
 				{

@@ -38,13 +38,13 @@ namespace RenriTia.RFID.RFIDAppFactory
 		}
 
 		/// <summary>
-		/// Closes the file; the new configuration opens its own.
+		/// No tags are written while the configuration is replaced; LoadConfigFile closes the
+		/// old file and opens the new one.
 		/// </summary>
 		public override void SetFilterConfiguration(Stream configStream)
 		{
 			lock(this)
 			{
-				CloseInfo();
 				base.SetFilterConfiguration(configStream);
 			}
 		}
@@ -57,6 +57,7 @@ namespace RenriTia.RFID.RFIDAppFactory
 				throw new FileListnerException("The configuration of {0} has no FileListnerSettings.",AppId);
 			m_FileLocation = Path.Combine(BasePath,settings.GetAttribute("Location"));
 			mFileSize = settings.GetAttribute("Size").Length > 0 ? Convert.ToUInt32(settings.GetAttribute("Size")) : 0;
+			CloseInfo();
 			m_StrWriter = new StreamWriter(m_FileLocation,true);
 		}
 

@@ -176,15 +176,19 @@ namespace RFIDAppFactory.Tests
 		[Fact]
 		public void AnAppsConfigurationIsReadBackReplacedAndKeptForTheNextStart()
 		{
-			string serial = PlaceTag();
 			RenriTia.RFID.RFIDAppFactory.RFIDAppFactory factory = StartFactory();
 			factory.GetOrCreateApp("Gate4", "RFIDAppFileListener", Config("Gate4", "<FileListnerSettings Location=\"Gate4.txt\" Size=\"0\" />"));
 			string config = new StreamReader(factory.GetAppConfiguration("Gate4")).ReadToEnd();
 			Assert.Contains("Location=\"Gate4.txt\"", config);
 
+			// A refused configuration leaves the application running as it was.
+			Assert.Throws<ListnerException>(() => factory.SetAppConfiguration("Gate4", new MemoryStream(Encoding.UTF8.GetBytes(config.Replace("<FilterID>DockDoor</FilterID>", "")))));
+			string later = PlaceTag();
+			Assert.True(WaitFor(() => ReadText(Path.Combine(basePath, "AppConfig", "Gate4.txt")).Contains(later)));
+
 			factory.SetAppConfiguration("Gate4", new MemoryStream(Encoding.UTF8.GetBytes(config.Replace("Gate4.txt", "Gate4b.txt"))));
 			string file = Path.Combine(basePath, "AppConfig", "Gate4b.txt");
-			Assert.True(WaitFor(() => File.Exists(file) && ReadText(file).Contains(serial)));
+			Assert.True(WaitFor(() => File.Exists(file) && ReadText(file).Contains(later)));
 			factory.Close();
 
 			// A new factory over the same base path brings the application back, as configured last.
@@ -200,7 +204,9 @@ namespace RFIDAppFactory.Tests
 		{
 			PlaceTag();
 			RenriTia.RFID.RFIDAppFactory.RFIDAppFactory factory = StartFactory();
-			factory.GetOrCreateApp("Gate5", "RFIDAppFileListener", Config("Gate5", "<FileListnerSettings Location=\"Gate5.txt\" Size=\"0\" />"));
+			Stream config = Config("Gate5", "<FileListnerSettings Location=\"Gate5.txt\" Size=\"0\" />");
+			config = new MemoryStream(Encoding.UTF8.GetBytes(new StreamReader(config).ReadToEnd().Replace("BufferSize=\"100\"", "BufferSize=\"2\"")));
+			factory.GetOrCreateApp("Gate5", "RFIDAppFileListener", config);
 			int stateChanges = 0;
 			factory.OnStateChanged += delegate { Interlocked.Increment(ref stateChanges); };
 			Assert.True(factory.GetAppStatus("Gate5"));
@@ -211,6 +217,9 @@ namespace RFIDAppFactory.Tests
 			string appInfo;
 			factory.GetAppInfoString("Gate5", out appInfo);
 			Assert.Contains(",NotASData,", appInfo);
+			// A disabled application queues no more tags, so its small buffer loses none.
+			Thread.Sleep(4000);
+			Assert.Empty(factory.GetRFIDApp("Gate5").TellErrorRecords(-1));
 
 			Assert.True(factory.DeleteApp("Gate5"));
 			Assert.Empty(factory.GetRFIDApps());
