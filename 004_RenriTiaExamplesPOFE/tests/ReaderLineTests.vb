@@ -32,6 +32,8 @@ Public Class ReaderLineTests
     Private Shared Sub MoveTag(serial As String, reader As String, detailId As Long, expected As String)
         TagField.Place(serial & " EMSLRP " & reader)
         Assert.True(WaitFor(Function() Status(detailId) = expected), reader & ": " & Status(detailId) & " instead of " & expected)
+        ' Station 1 marks the line before it writes the tag, so the tag moves on once it holds the mark.
+        If expected = "B" Then Assert.True(WaitFor(Function() TagText(reader).Substring(11, 1) = "B"), TagText(reader))
     End Sub
 
     ''' <summary>The tag's first bytes, read through the RFID client library.</summary>
@@ -51,7 +53,6 @@ Public Class ReaderLineTests
         Assert.True(WaitFor(Function() Status(lineA) = "Q" AndAlso Status(lineB) = "Q"))
 
         MoveTag("E00700000000AA01", "READER00001", lineA, "B")
-        ' Station 1 marks the line before it writes the tag.
         Dim frame As String = lineA.ToString("D10") & "AB" & New String(Chr(0), 6)
         Assert.True(WaitFor(Function() TagText("READER00001") = frame), TagText("READER00001"))
         MoveTag("E00700000000AA01", "READER00002", lineA, "C")
