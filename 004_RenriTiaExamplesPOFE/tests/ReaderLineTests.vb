@@ -54,7 +54,7 @@ Public Class ReaderLineTests
 
         MoveTag("E00700000000AA01", "READER00001", lineA, "B")
         Dim frame As String = lineA.ToString("D10") & "AB" & New String(Chr(0), 6)
-        Assert.True(WaitFor(Function() TagText("READER00001") = frame), TagText("READER00001"))
+        Assert.Equal(frame, TagText("READER00001"))
         MoveTag("E00700000000AA01", "READER00002", lineA, "C")
         Assert.Equal(lineA.ToString("D10") & "AC00005" & Chr(0), TagText("READER00002"))
         MoveTag("E00700000000AA01", "READER00004", lineA, "V")

@@ -59,11 +59,11 @@ namespace RFIDAppFactory.Tests
 		}
 
 		/// <summary>A listener application's configuration over the DockDoor filter, with the given listener settings.</summary>
-		private static Stream Config(string name, string settings)
+		private static Stream Config(string name, string settings, int bufferSize = 100)
 		{
 			return new MemoryStream(Encoding.UTF8.GetBytes("<ListnerAppConfig Name=\"" + name + "\" Description=\"Dock door\">"
 				+ "<Server Protocol=\"tcp\" HostName=\"localhost\" RemotePort=\"18085\" URI=\"RFIDFilterFactory\" />"
-				+ "<FilterSettings BufferSize=\"100\"><Filters><FilterID>DockDoor</FilterID></Filters></FilterSettings>"
+				+ "<FilterSettings BufferSize=\"" + bufferSize + "\"><Filters><FilterID>DockDoor</FilterID></Filters></FilterSettings>"
 				+ "<LogFileName>" + name + ".log</LogFileName>" + settings + "</ListnerAppConfig>"));
 		}
 
@@ -204,9 +204,7 @@ namespace RFIDAppFactory.Tests
 		{
 			PlaceTag();
 			RenriTia.RFID.RFIDAppFactory.RFIDAppFactory factory = StartFactory();
-			Stream config = Config("Gate5", "<FileListnerSettings Location=\"Gate5.txt\" Size=\"0\" />");
-			config = new MemoryStream(Encoding.UTF8.GetBytes(new StreamReader(config).ReadToEnd().Replace("BufferSize=\"100\"", "BufferSize=\"2\"")));
-			factory.GetOrCreateApp("Gate5", "RFIDAppFileListener", config);
+			factory.GetOrCreateApp("Gate5", "RFIDAppFileListener", Config("Gate5", "<FileListnerSettings Location=\"Gate5.txt\" Size=\"0\" />", 2));
 			int stateChanges = 0;
 			factory.OnStateChanged += delegate { Interlocked.Increment(ref stateChanges); };
 			Assert.True(factory.GetAppStatus("Gate5"));
