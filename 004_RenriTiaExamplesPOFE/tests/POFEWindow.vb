@@ -18,6 +18,9 @@ Public MustInherit Class POFEWindow
             If GetType(Form).IsAssignableFrom(field.FieldType) Then field.SetValue(Nothing, Nothing)
         Next
         RenriTia.Examples.POFE.POFECommon.Common.Initializer()
+        ' No tag stands at the stations when the line starts, so it takes no line for a tag that
+        ' an earlier program left there.
+        TagField.Place()
         main = New FrmMain
         main.Show()
     End Sub

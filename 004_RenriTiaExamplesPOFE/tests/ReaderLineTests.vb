@@ -12,7 +12,6 @@ Public Class ReaderLineTests
     Private ReadOnly drugB As String = Unique("DrB")
 
     Public Sub New()
-        TagField.Place()
         ' The line starts empty: lines of earlier runs are reset (which empties the queue) and removed.
         Click(Menu("mnuReaderManager"), "cmdReset")
         Scalar("DELETE FROM OrderDetail")
