@@ -642,8 +642,10 @@ Public Class MainForm
 
     Private Sub mnuCopy_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuCopy.Click
         ' Under Mono the first SelectAll of a pane that ends in a new line selects nothing.
+        ' The caret goes back to the end, where ResultOutput and ErrorOutput insert.
         txtOutput.Select(0, txtOutput.TextLength)
         txtOutput.Copy()
+        txtOutput.Select(txtOutput.TextLength, 0)
     End Sub
 
     Private Sub mnuSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuSave.Click

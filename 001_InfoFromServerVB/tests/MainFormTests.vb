@@ -62,7 +62,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub TagsReadContinuouslyAreWrittenOnTheWindowsThreadAndCopied()
+    Public Sub TagsReadContinuouslyAreWrittenOnTheWindowsThreadAndCopiedAndLaterOutputFollows()
         Dim writers As New HashSet(Of Integer)
         AddHandler form.txtOutput.TextChanged, Sub() writers.Add(Threading.Thread.CurrentThread.ManagedThreadId)
         TagField.Place()
@@ -77,7 +77,12 @@ Public Class MainFormTests
         Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, writers)
 
         form.mnuCopy.PerformClick()
-        Assert.Equal(form.txtOutput.Text, Clipboard.GetText())
+        Dim copied As String = form.txtOutput.Text
+        Assert.Equal(copied, Clipboard.GetText())
+        ' The next output goes after the copied text.
+        Execute("READER00001", "Read Tag Data", "900", "8", "3000")
+        Assert.StartsWith(copied, form.txtOutput.Text)
+        Assert.Contains("Enter a value between 0 and 735", form.txtOutput.Text)
     End Sub
 
     <Theory>

@@ -213,8 +213,9 @@ Public Class FrmMain
     End Sub
 
     Private Sub mnuCopy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuCopy.Click
-        rtxtOutput.SelectAll()
+        rtxtOutput.Select(0, rtxtOutput.TextLength)
         rtxtOutput.Copy()
+        rtxtOutput.Select(rtxtOutput.TextLength, 0)
     End Sub
 
     Private Sub mnuSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuSave.Click
@@ -226,8 +227,9 @@ Public Class FrmMain
     End Sub
 
     Private Sub cmnuCopy_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmnuCopy.Click
-        rtxtOutput.SelectAll()
+        rtxtOutput.Select(0, rtxtOutput.TextLength)
         rtxtOutput.Copy()
+        rtxtOutput.Select(rtxtOutput.TextLength, 0)
     End Sub
 
     Private Sub cmnuSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmnuSave.Click

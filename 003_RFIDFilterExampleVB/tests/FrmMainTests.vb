@@ -24,7 +24,7 @@ Public Class FrmMainTests
     End Sub
 
     <Fact>
-    Public Sub ASelectedFilterShowsItsEventsAsTheyArriveWrittenOnTheWindowsThread()
+    Public Sub ASelectedFilterShowsItsEventsAsTheyArriveWrittenOnTheWindowsThreadAndCopied()
         Dim writers As New HashSet(Of Integer)
         AddHandler form.rtxtOutput.TextChanged, Sub() writers.Add(Threading.Thread.CurrentThread.ManagedThreadId)
         form.tvwMain.SelectedNode = form.tvwMain.Nodes(0).Nodes(0)
@@ -36,6 +36,14 @@ Public Class FrmMainTests
         TagField.Place()
         Assert.True(WaitFor(Function() form.rtxtOutput.Text.Contains("Tags Changed")), form.rtxtOutput.Text)
         Assert.Equal({Threading.Thread.CurrentThread.ManagedThreadId}, writers)
+
+        ' Copy takes the whole pane, and the next event goes after it.
+        form.mnuCopy.PerformClick()
+        Dim copied As String = form.rtxtOutput.Text
+        Assert.Equal(copied, Clipboard.GetText())
+        TagField.Place("0A0B0C0D EMSHMS READER00001")
+        Assert.True(WaitFor(Function() form.rtxtOutput.Text.Length > copied.Length), form.rtxtOutput.Text)
+        Assert.StartsWith(copied, form.rtxtOutput.Text)
 
         form.mnuClearAll.PerformClick()
         Assert.Equal("", form.rtxtOutput.Text)
