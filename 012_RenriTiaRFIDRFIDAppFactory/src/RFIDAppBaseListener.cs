@@ -71,14 +71,27 @@ namespace RenriTia.RFID.RFIDAppFactory
 		#region MethodsImplementation
 		/// <summary>
 		/// Replaces the configuration: the filters are subscribed to again and the file is saved.
-		/// An incomplete configuration is refused before the old one is let go.
+		/// A configuration that is refused, also for an unknown filter, leaves the old one in place.
 		/// </summary>
 		public virtual void SetFilterConfiguration(Stream configStream)
 		{
 			bool connected = m_RFIDFilter != null;
+			XmlDocument oldDoc = xDoc;
 			ValidateConfigFile(configStream);
+			try
+			{
+				if(connected)
+					foreach(XmlNode filterId in xDoc.SelectNodes("/ListnerAppConfig/FilterSettings/Filters/FilterID"))
+						m_filterFactory.GetFilterStatus(filterId.InnerText);
+				LoadConfigFile(xDoc);
+			}
+			catch
+			{
+				xDoc = oldDoc;
+				LoadConfigFile(xDoc);
+				throw;
+			}
 			RemoveFilterEvtHandler();
-			LoadConfigFile(xDoc);
 			Save();
 			if(connected)
 				InitFilter();

@@ -181,10 +181,22 @@ namespace RFIDAppFactory.Tests
 			string config = new StreamReader(factory.GetAppConfiguration("Gate4")).ReadToEnd();
 			Assert.Contains("Location=\"Gate4.txt\"", config);
 
-			// A refused configuration leaves the application running as it was.
-			Assert.Throws<ListnerException>(() => factory.SetAppConfiguration("Gate4", new MemoryStream(Encoding.UTF8.GetBytes(config.Replace("<FilterID>DockDoor</FilterID>", "")))));
-			string later = PlaceTag();
-			Assert.True(WaitFor(() => ReadText(Path.Combine(basePath, "AppConfig", "Gate4.txt")).Contains(later)));
+			// A refused configuration leaves the application running as it was: its tags, its info and its saved configuration.
+			string info;
+			factory.GetAppInfoString("Gate4", out info);
+			string later = null;
+			string renamed = config.Replace("Name=\"Gate4\"", "Name=\"Other\"");
+			foreach (string refused in new[] { config.Replace("<FilterID>DockDoor</FilterID>", ""), renamed.Replace("DockDoor", "NoSuchFilter"),
+				renamed.Remove(renamed.IndexOf("<FileListnerSettings")) + "</ListnerAppConfig>" })
+			{
+				Assert.ThrowsAny<Exception>(() => factory.SetAppConfiguration("Gate4", new MemoryStream(Encoding.UTF8.GetBytes(refused))));
+				later = PlaceTag();
+				Assert.True(WaitFor(() => ReadText(Path.Combine(basePath, "AppConfig", "Gate4.txt")).Contains(later)), refused);
+				string infoNow;
+				factory.GetAppInfoString("Gate4", out infoNow);
+				Assert.Equal(info, infoNow);
+				Assert.Equal(config, new StreamReader(factory.GetAppConfiguration("Gate4")).ReadToEnd());
+			}
 
 			factory.SetAppConfiguration("Gate4", new MemoryStream(Encoding.UTF8.GetBytes(config.Replace("Gate4.txt", "Gate4b.txt"))));
 			string file = Path.Combine(basePath, "AppConfig", "Gate4b.txt");
