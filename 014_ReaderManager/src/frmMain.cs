@@ -820,11 +820,11 @@ namespace ReaderManager
 				MessageBox.Show("Please add a gateway first");
 				return;
 			}
-			// When a reader or node is selected, the first gateway in the tree is selected
+			// When a reader or node or nothing is selected, the first gateway in the tree is selected
 			// instead, so the dialog below is pre-filled with a gateway ID.
 			if(tvwReaders.Nodes.Count > 0)
 			{
-				if(tvwReaders.SelectedNode.Text.IndexOf("TCP") == -1)
+				if(tvwReaders.SelectedNode == null || tvwReaders.SelectedNode.Text.IndexOf("TCP") == -1)
 				{
 					for(int i = 0; i < tvwReaders.Nodes.Count; i++)
 					{
@@ -838,7 +838,7 @@ namespace ReaderManager
 			}
 			// Reached with no gateway in the tree despite gwArray being non-empty, this check
 			// rejects the add.
-			if(tvwReaders.SelectedNode.Text.IndexOf("TCP") == -1)
+			if(tvwReaders.SelectedNode == null || tvwReaders.SelectedNode.Text.IndexOf("TCP") == -1)
 			{
 				MessageBox.Show("Please add a gateway first");
 				return;

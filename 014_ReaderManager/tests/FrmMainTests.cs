@@ -237,7 +237,7 @@ namespace ReaderManager.Tests
 		}
 
 		[Fact]
-		public void AfterRefreshADeletedGatewayIsRefusedForANewNode()
+		public void WithNothingSelectedANewNodeTakesTheFirstGatewayAndAfterRefreshADeletedOneIsRefused()
 		{
 			string gateway = Add<frmGatewayParam>("mnuEMSGW", d =>
 			{
@@ -247,17 +247,19 @@ namespace ReaderManager.Tests
 			Screen.Menu(main, "mnuRefresh");
 			Tree.SelectedNode = Node(gateway);
 			Screen.Menu(main, "mnuDeleteReader");
-			string status = null;
+			string status = null, offered = null;
 			screen.OnDialog<frmNodeParam>(d =>
 			{
+				offered = d.txtParamValue1.Text;
 				d.txtParamValue1.Text = gateway;
 				Screen.Get<TextBox>(d, "txtParamValue2").Text = "2";
 				Screen.Click(d, "butOK");
 				status = Screen.Get<StatusBarPanel>(d, "sbpDesc").Text;
 				d.Close();
 			});
-			Tree.SelectedNode = Node("READER00010");
+			Tree.SelectedNode = null;
 			Screen.Menu(main, "mnuEMS485");
+			Assert.Equal("READER00010", offered);
 			Assert.Equal("Please enter a valid gateway ID!", status);
 		}
 
