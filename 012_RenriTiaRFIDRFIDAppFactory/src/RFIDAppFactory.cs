@@ -495,10 +495,17 @@ namespace RenriTia.RFID.RFIDAppFactory
 		}
 
 		/// <summary>
-		/// The applications connect to their filters as they are made.
+		/// The applications connect to their filters as they are made; those that Disconnect
+		/// left disconnected connect again.
 		/// </summary>
 		public void Connect()
 		{
+			lock(m_AppHashLockObject)
+			{
+				foreach(IKTElement app in m_AppHash.Values)
+					if(app.State == KTElementStates.Disconnected)
+						app.Connect();
+			}
 			m_ElementState = KTElementStates.Connected;
 		}
 

@@ -115,7 +115,7 @@ namespace RFIDAppFactory.Tests
 		}
 
 		[Fact]
-		public void TheFileAppWritesItsFiltersTagsToItsFile()
+		public void TheFileAppWritesItsFiltersTagsToItsFileAlsoAfterItsFactoryConnectsAgain()
 		{
 			string serial = PlaceTag();
 			RenriTia.RFID.RFIDAppFactory.RFIDAppFactory factory = StartFactory();
@@ -128,6 +128,14 @@ namespace RFIDAppFactory.Tests
 			string appInfo;
 			Assert.True(factory.GetAppInfoString("Gate1", out appInfo));
 			Assert.Equal("Gate1,Dock door,RFIDAppFileListener,ASData,Log,NotError", appInfo);
+
+			// The host's life cycle takes the application with it, back to its filters.
+			factory.Stop();
+			factory.Disconnect();
+			factory.Connect();
+			factory.Start();
+			string later = PlaceTag();
+			Assert.True(WaitFor(() => ReadText(file).Contains("Tag Serial No.\t: " + later)), ReadText(file));
 		}
 
 		[Fact]
