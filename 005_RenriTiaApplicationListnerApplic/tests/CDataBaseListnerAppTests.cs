@@ -69,6 +69,16 @@ namespace DataBaseListnerApp.Tests
 		}
 
 		[Fact]
+		public void AFilterPortInUseIsReportedAndTheLogIsLetGo()
+		{
+			File.WriteAllText("DataBaseListnerApp.Config",
+				File.ReadAllText("DataBaseListnerApp.Config").Replace("FilterPort=\"0\"", "FilterPort=\"18085\""));
+			GenericAppException ex = Assert.Throws<GenericAppException>(() => new CDataBaseListnerApp());
+			Assert.Contains("[CListnerAppBase::CListnerAppBase] failed", ex.Message);
+			new FileStream("DataBaseListnerApp.log", FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close();
+		}
+
+		[Fact]
 		public void AWrongDatabasePasswordIsReported()
 		{
 			File.WriteAllText("DataBaseListnerApp.Config",

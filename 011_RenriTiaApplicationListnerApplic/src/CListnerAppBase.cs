@@ -121,6 +121,7 @@ namespace RenriTia.Application.ListnerApplication
 			}
 			catch (Exception e)
 			{
+				Stop();
 				throw new GenericAppException("[CListnerAppBase::CListnerAppBase] failed: " + e.Message, e);
 			}
 		}
@@ -169,6 +170,8 @@ namespace RenriTia.Application.ListnerApplication
 
 			if(m_ConnStatus == ConnectionState.CONNECTED)
 			{
+				// The handler of an earlier connection goes first, so events do not come twice.
+				try { RemoveFilterEvtHandler(); } catch (Exception) { }
 				GetFilterAndFilterHandler();
 				if(m_RFIDFilter == null)
 					throw new GenericAppException("Invalid Filter instace found");
@@ -338,10 +341,10 @@ namespace RenriTia.Application.ListnerApplication
 								if(hashVal.IsArray)
 								{
 									RFIDTag[] uidArrayVal = (RFIDTag[]) enumerator.Value;
-									TAGWrapper tagWrapper = new TAGWrapper();
 									
 									foreach(RFIDTag uidObject in uidArrayVal)
 									{
+										TAGWrapper tagWrapper = new TAGWrapper();
 										if(uidObject.TagData != null && uidObject.TagData.Length > 0)
 										{
 											tagWrapper.tagData = uidObject.TagData;
@@ -613,6 +616,8 @@ namespace RenriTia.Application.ListnerApplication
                 m_pollFlag = false;
                 if (m_ThreadAtQue != null)
                 {
+                    if ((m_ThreadAtQue.ThreadState & ThreadState.Suspended) != 0)
+                        m_ThreadAtQue.Resume();
                     m_ThreadAtQue.Abort();
                     m_ThreadAtQue.Join(500);
                     m_ThreadAtQue = null;

@@ -83,7 +83,7 @@ namespace RenriTia.Application.ListnerApplication
 		//Client related Functions
 		public string AddClient()
 		{
-			lock(clientLock)
+			lock(arrLock)
 			{
 				if(connectionCnt > MAX_CONNECTIONS)
 				{
@@ -105,7 +105,7 @@ namespace RenriTia.Application.ListnerApplication
 
 		public void RemoveClient(string conID)
 		{
-			lock(clientLock)
+			lock(arrLock)
 			{
 				CheckConnection(conID);			
 				CIHash.Remove(conID);
@@ -137,7 +137,11 @@ namespace RenriTia.Application.ListnerApplication
 			Status overWriteFlag = Status.Success;
 			lock(arrLock)
 			{
-				if (size == capacity)
+				// Data is overwritten only where a client's unread tags fill the buffer.
+				bool overflow = false;
+				foreach (ConnectionInfo ci in CIHash.Values)
+					overflow = overflow || ci.isOverWritten;
+				if (overflow)
 				{
 					if (logTagLastTime)
 						logTagCounter++;
@@ -185,7 +189,7 @@ namespace RenriTia.Application.ListnerApplication
 					size = capacity;
 
 				if (size > 0)
-					Monitor.Pulse(arrLock);
+					Monitor.PulseAll(arrLock);
 			}
 			return overWriteFlag;			
 		}			

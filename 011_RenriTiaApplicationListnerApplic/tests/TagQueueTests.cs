@@ -1,5 +1,6 @@
 using System.Collections.Generic;
 using System.Linq;
+using System.Threading;
 using RenriTia.Application.ListnerApplication;
 using Xunit;
 
@@ -36,6 +37,25 @@ namespace ListnerApplication.Tests
 		}
 
 		[Fact]
+		public void EveryClientWaitingForTagsGetsTheNextOne()
+		{
+			TagQueue queue = new TagQueue("F1", 5);
+			string[] clients = { queue.AddClient(), queue.AddClient() };
+			string[] read = new string[2];
+			Thread[] waiting = Enumerable.Range(0, 2).Select(i => new Thread(() =>
+			{
+				TagQueue.Status status;
+				read[i] = string.Join(",", queue.GetTags(clients[i], 1, out status, 5000).Select(t => t.tagSerialNo));
+			})).ToArray();
+			foreach (Thread thread in waiting)
+				thread.Start();
+			Thread.Sleep(500);
+			queue.AddTag(Tag("1"));
+			Assert.True(waiting.All(thread => thread.Join(2000)));
+			Assert.Equal(new[] { "1", "1" }, read);
+		}
+
+		[Fact]
 		public void AfterTheBufferWrapsNoOldTagIsReadAgain()
 		{
 			TagQueue queue = new TagQueue("F1", 3);
@@ -44,7 +64,7 @@ namespace ListnerApplication.Tests
 			foreach (string serial in new[] { "1", "2", "3" })
 				queue.AddTag(Tag(serial));
 			Assert.Equal(new[] { "1", "2", "3" }, Read(queue, client, out status));
-			queue.AddTag(Tag("4"));
+			Assert.Equal(TagQueue.Status.Success, queue.AddTag(Tag("4")));
 			queue.AddTag(Tag("5"));
 			Assert.Equal(new[] { "4", "5" }, Read(queue, client, out status));
 			Assert.Empty(Read(queue, client, out status));
