@@ -258,11 +258,11 @@ Public Class MainForm
                                     lOutputStr = lExecuteStatusEnum.ToString() + vbCrLf
                                     If Not lErrorCode Is Nothing Then
                                         Dim lErrCode As Object = lParam(lErrorCode)
-                                        lOutputStr = "Error Code : " + lErrCode.ToString() + vbCrLf
+                                        lOutputStr = lOutputStr + "Error Code : " + lErrCode.ToString() + vbCrLf
                                     End If
                                     If Not lErrorDescription Is Nothing Then
                                         Dim lErrDesc As String = CType(lParam(lErrorDescription), String)
-                                        lOutputStr = "Error Description : " + lErrDesc + vbCrLf
+                                        lOutputStr = lOutputStr + "Error Description : " + lErrDesc + vbCrLf
                                     End If
                                 End If
                             End If
@@ -431,15 +431,14 @@ Public Class MainForm
                             Dim lTempByte() As Byte
 
                             Do
-                                ' Tokens are split on a space or a comma, one token per pass. The
-                                ' loop only continues while a separator is found after position 0,
-                                ' so a separator at the very start does not split.
+                                ' Tokens are split on a space or a comma, one token per pass; the
+                                ' separators after a token go with it, so "1, 2" gives 1 and 2.
                                 lSepertorIndex = inputParameter.IndexOfAny(New Char() {" "c, ","c})
                                 lInput = inputParameter
 
                                 If lSepertorIndex > 0 Then
                                     lInput = inputParameter.Substring(0, lSepertorIndex)
-                                    inputParameter = inputParameter.Substring(lSepertorIndex + 1)
+                                    inputParameter = inputParameter.Substring(lSepertorIndex + 1).TrimStart(New Char() {" "c, ","c})
 
                                 End If
                                 lInput = lInput.Trim
@@ -704,6 +703,7 @@ Public Class MainForm
         Do
             'Store in number variable and also compares
             Dim lTempIndex As Object = lCaption.LastIndexOf(lReplaceChar)
+            If lTempIndex < 0 Then Exit Do
             If lTempIndex > 0 Then
                 lCaption = lCaption.Substring(0, lTempIndex)
             Else

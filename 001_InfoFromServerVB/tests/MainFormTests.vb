@@ -43,7 +43,7 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub AWriteThenAReadShowsTheWrittenBytes()
-        Execute("READER00001", "Write Tag Data", "4", "3", "0x41 0x42,43h", "3000")
+        Execute("READER00001", "Write Tag Data", "4", "3", "0x41, 0x42 43h", "3000")
         Assert.True(WaitFor(Function() form.txtOutput.Text.Contains("Response received")), form.txtOutput.Text)
         form.mnuClear.PerformClick()
         Assert.Equal("", form.txtOutput.Text)
