@@ -49,6 +49,8 @@ Public Class AddressBookAndCatalogTests
     <Fact>
     Public Sub ATradeItemIsCreatedModifiedAndDeleted()
         Dim name As String = Unique("Item")
+        Assert.Equal("One or more mandatory fields does't contain data", NewTradeItem(name, "three"))
+        Assert.Equal(0, CInt(Scalar("SELECT COUNT(*) FROM Product_Catalog WHERE Name = @p0", name)))
         Assert.Equal("New Trade Item added successfully", NewTradeItem(name))
         Dim form As Form = Menu("mnuModifyTradeItm")
         Pick(form, "cboSelect", name)
@@ -59,6 +61,10 @@ Public Class AddressBookAndCatalogTests
 
         Pick(form, "cboSelect", name)
         Field(form, "txtShipInstr").Text = ""
+        Click(form, "cmdModify")
+        Assert.Equal("One or more mandatory fields does't contain data", boxes.Last)
+        Pick(form, "cboSelect", name)
+        Field(form, "txtQuantity").Text = "seven"
         Click(form, "cmdModify")
         Assert.Equal("One or more mandatory fields does't contain data", boxes.Last)
 

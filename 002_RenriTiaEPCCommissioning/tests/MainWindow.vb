@@ -47,10 +47,10 @@ Public MustInherit Class MainWindow
         Return boxes.Last
     End Function
 
-    Protected Function NewTradeItem(name As String) As String
+    Protected Function NewTradeItem(name As String, Optional quantity As String = "3") As String
         Dim form As Form = Menu("mnuCreateTradeItm")
         For Each box As TextBox In Field(form, "GroupBox1").Controls.OfType(Of TextBox)()
-            box.Text = If(box.Name = "txtName", name, If(box.Name = "txtQuantity", "3", "0614141000012"))
+            box.Text = If(box.Name = "txtName", name, If(box.Name = "txtQuantity", quantity, "0614141000012"))
         Next
         Click(form, "cmdSubmit")
         Return boxes.Last

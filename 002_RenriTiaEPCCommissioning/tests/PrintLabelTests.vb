@@ -86,9 +86,11 @@ Public Class PrintLabelTests
     End Sub
 
     <Fact>
-    Public Sub AnEmptyWeightIsRefused()
+    Public Sub AnEmptyOrNonNumericWeightIsRefused()
         Dim details As PrintIndividualLabel = StartPrinting(Unique("PO"))
         Assert.Null(Preview(details, ""))
+        Assert.Equal("One or more mandatory fields does't contain data", boxes.Last)
+        Assert.Null(Preview(details, "heavy"))
         Assert.Equal("One or more mandatory fields does't contain data", boxes.Last)
     End Sub
 End Class

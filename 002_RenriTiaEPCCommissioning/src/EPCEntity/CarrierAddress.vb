@@ -227,13 +227,16 @@ Public Class CarrierAddress
                                         SQLHelper.SQLCreateCarrierAddress, _
                                         sqlParameters)
 
-        numAffectedRow = cmd.ExecuteNonQuery
-        ' Clearing detaches the parameters from this command. A SqlParameter can belong to only
-        ' one parameter collection at a time.
-        cmd.Parameters.Clear()
-        cmd.Dispose()
+        Try
+            numAffectedRow = cmd.ExecuteNonQuery
+        Finally
+            ' Clearing detaches the parameters from this command. A SqlParameter can belong to only
+            ' one parameter collection at a time.
+            cmd.Parameters.Clear()
+            cmd.Dispose()
 
-        DataAccessHelper.DisconnectDB()
+            DataAccessHelper.DisconnectDB()
+        End Try
 
     End Sub
 
@@ -253,12 +256,14 @@ Public Class CarrierAddress
 
         ' The result table is named "CarrierAddress". Callers must use this name to find it in the
         ' returned DataSet.
-        da.Fill(ds, "CarrierAddress")
+        Try
+            da.Fill(ds, "CarrierAddress")
+        Finally
+            da.Dispose()
+            cmd.Dispose()
 
-        da.Dispose()
-        cmd.Dispose()
-
-        DataAccessHelper.DisconnectDB()
+            DataAccessHelper.DisconnectDB()
+        End Try
 
         ' The DataSet is returned after the connection is released. It holds its own copy of the
         ' rows, so it stays readable.
@@ -330,11 +335,14 @@ Public Class CarrierAddress
                                         SQLHelper.SQLModifyCarrierAddress, _
                                         sqlParameters)
 
-        numAffectedRow = cmd.ExecuteNonQuery
-        cmd.Parameters.Clear()
-        cmd.Dispose()
+        Try
+            numAffectedRow = cmd.ExecuteNonQuery
+        Finally
+            cmd.Parameters.Clear()
+            cmd.Dispose()
 
-        DataAccessHelper.DisconnectDB()
+            DataAccessHelper.DisconnectDB()
+        End Try
 
     End Sub
 
@@ -355,11 +363,14 @@ Public Class CarrierAddress
                                         SQLHelper.SQLDeleteCarrierAddress, _
                                         sqlParameter)
 
-        numAffectedRow = cmd.ExecuteNonQuery
-        cmd.Parameters.Clear()
-        cmd.Dispose()
+        Try
+            numAffectedRow = cmd.ExecuteNonQuery
+        Finally
+            cmd.Parameters.Clear()
+            cmd.Dispose()
 
-        DataAccessHelper.DisconnectDB()
+            DataAccessHelper.DisconnectDB()
+        End Try
 
     End Sub
 

@@ -156,17 +156,19 @@ Namespace EPCEntity
       DataAccessHelper.PrepareCommand(sqlConn, sqlCmd, SQLHelper.SQLCreateLabelMaster, params)
 
       'execute the command
-      numberOfRowsAffected = sqlCmd.ExecuteNonQuery()
+      Try
+        numberOfRowsAffected = sqlCmd.ExecuteNonQuery()
+      Finally
 
+        'clear the parameters collection of this command object
+        sqlCmd.Parameters.Clear()
 
-      'clear the parameters collection of this command object
-      sqlCmd.Parameters.Clear()
+        'dispose the sqlCommand reference variable
+        sqlCmd.Dispose()
 
-      'dispose the sqlCommand reference variable
-      sqlCmd.Dispose()
-
-      'disconnect from database
-      DataAccessHelper.DisconnectDB()
+        'disconnect from database
+        DataAccessHelper.DisconnectDB()
+      End Try
 
     End Sub
 
@@ -200,13 +202,15 @@ Namespace EPCEntity
 
       ' The first result set becomes the table LabelMasterDetails. If the command returns more,
       ' the adapter names them LabelMasterDetails1, LabelMasterDetails2 and so on.
-      da.Fill(ds, "LabelMasterDetails")
+      Try
+        da.Fill(ds, "LabelMasterDetails")
+      Finally
+        da.Dispose()
+        sqlCmd.Dispose()
 
-      da.Dispose()
-      sqlCmd.Dispose()
-
-      'disconnect from database
-      DataAccessHelper.DisconnectDB()
+        'disconnect from database
+        DataAccessHelper.DisconnectDB()
+      End Try
 
       Return ds
 
@@ -241,14 +245,13 @@ Namespace EPCEntity
         ' Any failure while connecting, preparing or filling is rethrown as "Unable to populate
         ' DataSet 'LabelMaster'", with the first error kept as InnerException.
         Throw New Exception("Unable to populate DataSet '" & DATASET_NAME & "'", ex)
+      Finally
+        da.Dispose()
+        sqlCmd.Dispose()
+
+        'disconnect from database
+        DataAccessHelper.DisconnectDB()
       End Try
-
-
-      da.Dispose()
-      sqlCmd.Dispose()
-
-      'disconnect from database
-      DataAccessHelper.DisconnectDB()
 
       Return ds
 

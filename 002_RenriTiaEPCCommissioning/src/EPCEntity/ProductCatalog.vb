@@ -183,16 +183,18 @@ Namespace EPCEntity
       DataAccessHelper.PrepareCommand(sqlConn, sqlCmd, SQLHelper.SQLCreateProductCatalog, params)
 
       'execute the command
-      numberOfRowsAffected = sqlCmd.ExecuteNonQuery()
+      Try
+        numberOfRowsAffected = sqlCmd.ExecuteNonQuery()
+      Finally
+        'clear the parameters collection of this command object
+        sqlCmd.Parameters.Clear()
 
-      'clear the parameters collection of this command object
-      sqlCmd.Parameters.Clear()
+        'dispose the sqlCommand reference variable
+        sqlCmd.Dispose()
 
-      'dispose the sqlCommand reference variable
-      sqlCmd.Dispose()
-
-      'disconnect from database
-      DataAccessHelper.DisconnectDB()
+        'disconnect from database
+        DataAccessHelper.DisconnectDB()
+      End Try
 
 
 
@@ -234,14 +236,13 @@ Namespace EPCEntity
         ' Any failure while connecting, preparing or filling is rethrown as "Unable to populate
         ' DataSet 'ProcuctCatalog'", with the original error kept as InnerException.
         Throw New Exception("Unable to populate DataSet '" & DATASET_NAME & "'", ex)
+      Finally
+        da.Dispose()
+        sqlCmd.Dispose()
+
+        'disconnect from database
+        DataAccessHelper.DisconnectDB()
       End Try
-
-
-      da.Dispose()
-      sqlCmd.Dispose()
-
-      'disconnect from database
-      DataAccessHelper.DisconnectDB()
 
       Return ds
 
@@ -288,16 +289,18 @@ Namespace EPCEntity
       DataAccessHelper.PrepareCommand(sqlConn, sqlCmd, SQLHelper.SQLModifyProductCatalog, params)
 
       'execute the command
-      numberOfRowsAffected = sqlCmd.ExecuteNonQuery()
+      Try
+        numberOfRowsAffected = sqlCmd.ExecuteNonQuery()
+      Finally
+        'clear the parameters collection of this command object
+        sqlCmd.Parameters.Clear()
 
-      'clear the parameters collection of this command object
-      sqlCmd.Parameters.Clear()
+        'dispose the sqlCommand reference variable
+        sqlCmd.Dispose()
 
-      'dispose the sqlCommand reference variable
-      sqlCmd.Dispose()
-
-      'disconnect from database
-      DataAccessHelper.DisconnectDB()
+        'disconnect from database
+        DataAccessHelper.DisconnectDB()
+      End Try
 
 
     End Sub
@@ -323,16 +326,18 @@ Namespace EPCEntity
       DataAccessHelper.PrepareCommand(sqlConn, sqlCmd, SQLHelper.SQLDeleteProductCatalog, param)
 
       'execute the command
-      numberOfRowsAffected = sqlCmd.ExecuteNonQuery()
+      Try
+        numberOfRowsAffected = sqlCmd.ExecuteNonQuery()
+      Finally
+        'clear the parameters collection of this command object
+        sqlCmd.Parameters.Clear()
 
-      'clear the parameters collection of this command object
-      sqlCmd.Parameters.Clear()
+        'dispose the sqlCommand reference variable
+        sqlCmd.Dispose()
 
-      'dispose the sqlCommand reference variable
-      sqlCmd.Dispose()
-
-      'disconnect from database
-      DataAccessHelper.DisconnectDB()
+        'disconnect from database
+        DataAccessHelper.DisconnectDB()
+      End Try
 
     End Sub
 

@@ -250,14 +250,17 @@ Namespace EPCEntity
             DataAccessHelper.PrepareCommand(dbConnection, SQLInsertCmd, SQLHelper.SQLCreateShipFromAddress(), SQLParameters)
 
             ' Insert record
-            affectedRows = SQLInsertCmd.ExecuteNonQuery()
-            ' Detaches the parameters before the command is disposed; a SqlParameter can belong to
-            ' only one parameter collection at a time.
-            SQLInsertCmd.Parameters.Clear()
-            SQLInsertCmd.Dispose()
+            Try
+                affectedRows = SQLInsertCmd.ExecuteNonQuery()
+            Finally
+                ' Detaches the parameters before the command is disposed; a SqlParameter can belong to
+                ' only one parameter collection at a time.
+                SQLInsertCmd.Parameters.Clear()
+                SQLInsertCmd.Dispose()
 
-            ' Disconnect from database
-            DataAccessHelper.DisconnectDB()
+                ' Disconnect from database
+                DataAccessHelper.DisconnectDB()
+            End Try
         End Sub
 
         ''' <summary>
@@ -284,13 +287,15 @@ Namespace EPCEntity
             SQLAdapter.SelectCommand = SQLSelectCmd
 
             ' Fill data based on SELECT command
-            SQLAdapter.Fill(ShipFromAddressDS, "ShipFromAddress")
+            Try
+                SQLAdapter.Fill(ShipFromAddressDS, "ShipFromAddress")
+            Finally
+                SQLAdapter.Dispose()
+                SQLSelectCmd.Dispose()
 
-            SQLAdapter.Dispose()
-            SQLSelectCmd.Dispose()
-
-            ' Disconnect from database
-            DataAccessHelper.DisconnectDB()
+                ' Disconnect from database
+                DataAccessHelper.DisconnectDB()
+            End Try
 
             Return ShipFromAddressDS
         End Function
@@ -355,12 +360,15 @@ Namespace EPCEntity
             DataAccessHelper.PrepareCommand(dbConnection, SQLUpdateCmd, SQLHelper.SQLModifyShipFromAddress(), SQLParameters)
 
             ' Update record
-            affectedRows = SQLUpdateCmd.ExecuteNonQuery()
-            SQLUpdateCmd.Parameters.Clear()
-            SQLUpdateCmd.Dispose()
+            Try
+                affectedRows = SQLUpdateCmd.ExecuteNonQuery()
+            Finally
+                SQLUpdateCmd.Parameters.Clear()
+                SQLUpdateCmd.Dispose()
 
-            ' Disconnect from database
-            DataAccessHelper.DisconnectDB()
+                ' Disconnect from database
+                DataAccessHelper.DisconnectDB()
+            End Try
         End Sub
 
         ''' <summary>
@@ -387,12 +395,15 @@ Namespace EPCEntity
             DataAccessHelper.PrepareCommand(dbConnection, SQLDeleteCmd, SQLHelper.SQLDeleteShipFromAddress(), parameter)
 
             ' Delete record
-            affectedRows = SQLDeleteCmd.ExecuteNonQuery()
-            SQLDeleteCmd.Parameters.Clear()
-            SQLDeleteCmd.Dispose()
+            Try
+                affectedRows = SQLDeleteCmd.ExecuteNonQuery()
+            Finally
+                SQLDeleteCmd.Parameters.Clear()
+                SQLDeleteCmd.Dispose()
 
-            ' Disconnect from database
-            DataAccessHelper.DisconnectDB()
+                ' Disconnect from database
+                DataAccessHelper.DisconnectDB()
+            End Try
         End Sub
     End Class
 End Namespace

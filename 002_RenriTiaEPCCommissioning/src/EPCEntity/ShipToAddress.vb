@@ -232,14 +232,17 @@ Namespace EPCEntity
             DataAccessHelper.PrepareCommand(dbConnection, SQLInsertCmd, SQLHelper.SQLCreateShipToAddress(), SQLParameters)
 
             ' Insert record
-            affectedRows = SQLInsertCmd.ExecuteNonQuery()
-            ' Detaches the parameters before the command is disposed; a SqlParameter can belong to
-            ' only one parameter collection at a time.
-            SQLInsertCmd.Parameters.Clear()
-            SQLInsertCmd.Dispose()
+            Try
+                affectedRows = SQLInsertCmd.ExecuteNonQuery()
+            Finally
+                ' Detaches the parameters before the command is disposed; a SqlParameter can belong to
+                ' only one parameter collection at a time.
+                SQLInsertCmd.Parameters.Clear()
+                SQLInsertCmd.Dispose()
 
-            ' Disconnect from database
-            DataAccessHelper.DisconnectDB()
+                ' Disconnect from database
+                DataAccessHelper.DisconnectDB()
+            End Try
         End Sub
 
         ''' <summary>
@@ -266,13 +269,15 @@ Namespace EPCEntity
             SQLAdapter.SelectCommand = SQLSelectCmd
 
             ' Fill data based on SELECT command
-            SQLAdapter.Fill(ShipToAddressDS, "ShipToAddress")
+            Try
+                SQLAdapter.Fill(ShipToAddressDS, "ShipToAddress")
+            Finally
+                SQLAdapter.Dispose()
+                SQLSelectCmd.Dispose()
 
-            SQLAdapter.Dispose()
-            SQLSelectCmd.Dispose()
-
-            ' Disconnect from database
-            DataAccessHelper.DisconnectDB()
+                ' Disconnect from database
+                DataAccessHelper.DisconnectDB()
+            End Try
 
             Return ShipToAddressDS
         End Function
@@ -333,12 +338,15 @@ Namespace EPCEntity
             DataAccessHelper.PrepareCommand(dbConnection, SQLUpdateCmd, SQLHelper.SQLModifyShipToAddress(), SQLParameters)
 
             ' Update record
-            affectedRows = SQLUpdateCmd.ExecuteNonQuery()
-            SQLUpdateCmd.Parameters.Clear()
-            SQLUpdateCmd.Dispose()
+            Try
+                affectedRows = SQLUpdateCmd.ExecuteNonQuery()
+            Finally
+                SQLUpdateCmd.Parameters.Clear()
+                SQLUpdateCmd.Dispose()
 
-            ' Disconnect from database
-            DataAccessHelper.DisconnectDB()
+                ' Disconnect from database
+                DataAccessHelper.DisconnectDB()
+            End Try
         End Sub
 
         ''' <summary>
@@ -365,12 +373,15 @@ Namespace EPCEntity
             DataAccessHelper.PrepareCommand(dbConnection, SQLDeleteCmd, SQLHelper.SQLDeleteShipToAddress(), parameter)
 
             ' Delete record
-            affectedRows = SQLDeleteCmd.ExecuteNonQuery()
-            SQLDeleteCmd.Parameters.Clear()
-            SQLDeleteCmd.Dispose()
+            Try
+                affectedRows = SQLDeleteCmd.ExecuteNonQuery()
+            Finally
+                SQLDeleteCmd.Parameters.Clear()
+                SQLDeleteCmd.Dispose()
 
-            ' Disconnect from database
-            DataAccessHelper.DisconnectDB()
+                ' Disconnect from database
+                DataAccessHelper.DisconnectDB()
+            End Try
         End Sub
     End Class
 End Namespace

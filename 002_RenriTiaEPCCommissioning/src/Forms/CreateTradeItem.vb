@@ -21,10 +21,10 @@ Partial Public Class CreateTradeItem
         valUPCCode = txtUPCCode.Text.Trim
         valUnitOfMeasure = cboUnitOfMeasure.Text.Trim
         If txtQuantity.Text.Trim <> String.Empty Then
-            valQty = Convert.ToSingle(txtQuantity.Text.Trim)
+            If Not Single.TryParse(txtQuantity.Text.Trim, valQty) Then valQty = -1
         Else
-            ' An empty quantity becomes -1 so that ValidateData reports it as a missing mandatory
-            ' field.
+            ' An empty quantity, like one that is not a number, becomes -1 so that ValidateData
+            ' reports it as a missing mandatory field.
             valQty = -1
         End If
         valMfrItmNo = txtMfrItmNo.Text.Trim

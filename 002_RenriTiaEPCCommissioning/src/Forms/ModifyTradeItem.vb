@@ -38,12 +38,14 @@ Partial Public Class ModifyTradeItem
 
     ''' <summary>
     ''' The trade item selected, with the values of the fields; Nothing when a mandatory field is
-    ''' empty, as CreateTradeItem requires them all.
+    ''' empty, as CreateTradeItem requires them all, or the quantity is not a number.
     ''' </summary>
     Private Function SelectedTradeItem() As EPCEntity.ProductCatalog
         For Each field As Control In New Control() {txtName, txtDesc, txtUPCCode, cboUnitOfMeasure, txtQuantity, txtMfrItmNo, txtShipInstr}
             If field.Text.Trim = String.Empty Then Return Nothing
         Next
+        Dim quantity As Single
+        If Not Single.TryParse(txtQuantity.Text.Trim, quantity) Then Return Nothing
         Dim tradeItem As New EPCEntity.ProductCatalog
         With tradeItem
             .ProductCatalogID = Convert.ToInt64(cboSelect.SelectedValue)

@@ -70,9 +70,10 @@ Public Class PrintIndividualLabel
     Private Sub GetFormValues()
         valTrackBol = Me.txtTrackBol.Text.Trim
         If Me.txtWeight.Text.Trim <> String.Empty Then
-            valWeight = Convert.ToSingle(Me.txtWeight.Text.Trim)
+            If Not Single.TryParse(Me.txtWeight.Text.Trim, valWeight) Then valWeight = -1
         Else
-            ' -1 marks an empty weight so ValidateData rejects it; a weight of 0 is accepted.
+            ' -1 marks an empty weight, like one that is not a number, so ValidateData rejects it;
+            ' a weight of 0 is accepted.
             valWeight = CType(-1, Single)
         End If
         valSize = Me.txtDimension.Text.Trim

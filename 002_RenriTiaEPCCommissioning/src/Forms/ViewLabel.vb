@@ -546,9 +546,9 @@ Namespace Forms
                 outParamHashTable = Nothing
                 mReader.Execute(command.CmdCode, inputParamHashTable, outParamHashTable)
             Catch ex As Exception
-                ' The handlers are removed and the exception is not passed on to the caller.
+                ' The handlers are removed and the exception is passed on to the caller.
                 UnregisterEvents()
-
+                Throw
             End Try
         End Sub
 
