@@ -63,18 +63,21 @@ Public Class DrugDA
         ' rows.
         AddHandler sqlDa.RowUpdated, AddressOf OnRowUpdated
         sqlDa.InsertCommand = GetInsertCommand(sqlConn)
-        sqlDa.Update(dsDrug, "DrugMaster")
-        If dsDrug.HasErrors Then
-            ' Only the first row in error has its error cleared; the pending changes are kept and
-            ' the method returns False.
-            dsDrug.Tables("DrugMaster").GetErrors()(0).ClearErrors()
-        Else
-            ' Marks every row unchanged, so a second Update call sends nothing.
-            dsDrug.AcceptChanges()
-            bSuccess = True
-        End If
-        sqlConn.Dispose()
-        sqlDa.Dispose()
+        Try
+            sqlDa.Update(dsDrug, "DrugMaster")
+            If dsDrug.HasErrors Then
+                ' Only the first row in error has its error cleared; the pending changes are kept and
+                ' the method returns False.
+                dsDrug.Tables("DrugMaster").GetErrors()(0).ClearErrors()
+            Else
+                ' Marks every row unchanged, so a second Update call sends nothing.
+                dsDrug.AcceptChanges()
+                bSuccess = True
+            End If
+        Finally
+            sqlConn.Dispose()
+            sqlDa.Dispose()
+        End Try
         Return bSuccess
     End Function
 
@@ -128,8 +131,9 @@ Public Class DrugDA
             sqlDa.Dispose()
             Return bSuccess
         Catch e As Exception
-            ' An exception also rolls back the pending edits before it is raised again to the
-            ' caller.
+            ' An exception also rolls back the pending edits and closes the connection before it
+            ' is raised again to the caller.
+            If Not sqlConn Is Nothing Then sqlConn.Dispose()
             If dsDrug.HasErrors Then
                 dsDrug.Tables("DrugMaster").GetErrors()(0).ClearErrors()
             End If
@@ -163,6 +167,7 @@ Public Class DrugDA
             sqlDa.Dispose()
             Return bSuccess
         Catch e As Exception
+            If Not sqlConn Is Nothing Then sqlConn.Dispose()
             If dsDrug.HasErrors Then
                 dsDrug.Tables("DrugMaster").GetErrors()(0).ClearErrors()
             End If

@@ -164,7 +164,8 @@ Namespace DataAccess
                 Return success
 
             Catch ex As Exception
-
+                ' Finally rolls back; the caller gets the cause.
+                Throw
 
             Finally
 
@@ -192,85 +193,92 @@ Namespace DataAccess
                 sqlConn.Open()
             End If
             Dim sqlTrans As SqlTransaction = sqlConn.BeginTransaction
+            Try
 
-            'Update patient first
-            Dim patientDataAdapt As SqlDataAdapter = New SqlDataAdapter
-            patientDataAdapt.UpdateCommand = GetPatientUpdateCommand(sqlConn)
-            patientDataAdapt.UpdateCommand.Transaction = sqlTrans
-            patientDataAdapt.Update(dsOrder, "PatientMaster")
+                'Update patient first
+                Dim patientDataAdapt As SqlDataAdapter = New SqlDataAdapter
+                patientDataAdapt.UpdateCommand = GetPatientUpdateCommand(sqlConn)
+                patientDataAdapt.UpdateCommand.Transaction = sqlTrans
+                patientDataAdapt.Update(dsOrder, "PatientMaster")
 
-            If dsOrder.HasErrors Then
-                Dim rowerror() As DataRow
-                rowerror = dsOrder.Tables("PatientMaster").GetErrors
-                rowerror(0).ClearErrors()
-                success = False
-            Else
-                success = True
-            End If
-            patientDataAdapt = Nothing
-
-            If success Then
-
-                'Update order master
-                orderDataAdapt = New SqlDataAdapter
-                orderDataAdapt.UpdateCommand = GetOrderMasterUpdateCommand(sqlConn)
-                orderDataAdapt.UpdateCommand.Transaction = sqlTrans
-                orderDataAdapt.Update(dsOrder, "OrderMaster")
                 If dsOrder.HasErrors Then
                     Dim rowerror() As DataRow
-                    rowerror = dsOrder.Tables("OrderMaster").GetErrors
+                    rowerror = dsOrder.Tables("PatientMaster").GetErrors
                     rowerror(0).ClearErrors()
                     success = False
                 Else
                     success = True
-                    Dim drOrderMaster As DataRow
-                    drOrderMaster = dsOrder.Tables("OrderMaster").Rows(dsOrder.Tables("OrderMaster").Rows.Count - 1)
-
                 End If
-            End If
-            orderDataAdapt = Nothing
+                patientDataAdapt = Nothing
 
-            If success Then
-                'Update Order Detail
-                orderDataAdapt = New SqlDataAdapter
-                AddHandler orderDataAdapt.RowUpdated, AddressOf OnRowUpdatedOrderDetail
+                If success Then
 
-                orderDataAdapt.UpdateCommand = GetOrderDetailUpdateCommand(sqlConn)
-                orderDataAdapt.UpdateCommand.Transaction = sqlTrans
+                    'Update order master
+                    orderDataAdapt = New SqlDataAdapter
+                    orderDataAdapt.UpdateCommand = GetOrderMasterUpdateCommand(sqlConn)
+                    orderDataAdapt.UpdateCommand.Transaction = sqlTrans
+                    orderDataAdapt.Update(dsOrder, "OrderMaster")
+                    If dsOrder.HasErrors Then
+                        Dim rowerror() As DataRow
+                        rowerror = dsOrder.Tables("OrderMaster").GetErrors
+                        rowerror(0).ClearErrors()
+                        success = False
+                    Else
+                        success = True
+                        Dim drOrderMaster As DataRow
+                        drOrderMaster = dsOrder.Tables("OrderMaster").Rows(dsOrder.Tables("OrderMaster").Rows.Count - 1)
 
-                ' The insert command lets lines added during an edit be stored.
-                ' OnRowUpdatedOrderDetail then gives them their server DetailId.
-                orderDataAdapt.InsertCommand = GetOrderDetailInsertCommand(sqlConn)
-                orderDataAdapt.InsertCommand.Transaction = sqlTrans
+                    End If
+                End If
+                orderDataAdapt = Nothing
 
-                orderDataAdapt.DeleteCommand = GetOrderDetailDeleteCommandByDetailId(sqlConn)
-                orderDataAdapt.DeleteCommand.Transaction = sqlTrans
+                If success Then
+                    'Update Order Detail
+                    orderDataAdapt = New SqlDataAdapter
+                    AddHandler orderDataAdapt.RowUpdated, AddressOf OnRowUpdatedOrderDetail
 
-                orderDataAdapt.Update(dsOrder, "OrderDetail")
+                    orderDataAdapt.UpdateCommand = GetOrderDetailUpdateCommand(sqlConn)
+                    orderDataAdapt.UpdateCommand.Transaction = sqlTrans
 
-                If dsOrder.HasErrors Then
-                    Dim rowerror() As DataRow
-                    rowerror = dsOrder.Tables("OrderDetail").GetErrors
-                    rowerror(0).ClearErrors()
-                    success = False
+                    ' The insert command lets lines added during an edit be stored.
+                    ' OnRowUpdatedOrderDetail then gives them their server DetailId.
+                    orderDataAdapt.InsertCommand = GetOrderDetailInsertCommand(sqlConn)
+                    orderDataAdapt.InsertCommand.Transaction = sqlTrans
+
+                    orderDataAdapt.DeleteCommand = GetOrderDetailDeleteCommandByDetailId(sqlConn)
+                    orderDataAdapt.DeleteCommand.Transaction = sqlTrans
+
+                    orderDataAdapt.Update(dsOrder, "OrderDetail")
+
+                    If dsOrder.HasErrors Then
+                        Dim rowerror() As DataRow
+                        rowerror = dsOrder.Tables("OrderDetail").GetErrors
+                        rowerror(0).ClearErrors()
+                        success = False
+                    Else
+                        success = True
+
+                    End If
+                    RemoveHandler orderDataAdapt.RowUpdated, AddressOf OnRowUpdatedOrderDetail
+                End If
+                orderDataAdapt = Nothing
+
+                If success Then
+                    sqlTrans.Commit()
+                    dsOrder.AcceptChanges()
+
                 Else
-                    success = True
-
+                    sqlTrans.Rollback()
+                    dsOrder.RejectChanges()
                 End If
-                RemoveHandler orderDataAdapt.RowUpdated, AddressOf OnRowUpdatedOrderDetail
-            End If
-            orderDataAdapt = Nothing
-
-            If success Then
-                sqlTrans.Commit()
-                dsOrder.AcceptChanges()
-
-            Else
+            Catch
+                ' A statement that throws rolls the transaction back before the error goes on.
                 sqlTrans.Rollback()
-                dsOrder.RejectChanges()
-            End If
-            sqlTrans.Dispose()
-            sqlConn.Dispose()
+                Throw
+            Finally
+                sqlTrans.Dispose()
+                sqlConn.Dispose()
+            End Try
             Return success
         End Function
 
@@ -401,79 +409,84 @@ Namespace DataAccess
                 sqlConn.Open()
             End If
             Dim sqlTrans As SqlTransaction = sqlConn.BeginTransaction
-
-            'Delete order detail first
-            orderDataAdapt = New SqlDataAdapter
-
-            orderDataAdapt.DeleteCommand = GetOrderDetailDeleteCommandByOrderId(sqlConn)
-            orderDataAdapt.DeleteCommand.Transaction = sqlTrans
             Try
-                ' A delete that touches no rows raises DBConcurrencyException and stops Update at
-                ' that row. It is caught so that the HasErrors check below decides between commit
-                ' and rollback.
-                orderDataAdapt.Update(dsOrder, "OrderDetail")
-            Catch eCon As DBConcurrencyException
-                Dim rowerror() As DataRow
-                rowerror = dsOrder.Tables("OrderDetail").GetErrors
-                rowerror(0).ClearErrors()
-            End Try
 
-            If dsOrder.HasErrors Then
-                Dim rowerror() As DataRow
-                rowerror = dsOrder.Tables("OrderDetail").GetErrors
-                rowerror(0).ClearErrors()
-                success = False
-            Else
-                success = True
-            End If
-
-            orderDataAdapt = Nothing
-
-            If success Then
-                'Delete order maser
+                'Delete order detail first
                 orderDataAdapt = New SqlDataAdapter
-                orderDataAdapt.DeleteCommand = GetOrderMasterDeleteCommand(sqlConn)
+
+                orderDataAdapt.DeleteCommand = GetOrderDetailDeleteCommandByOrderId(sqlConn)
                 orderDataAdapt.DeleteCommand.Transaction = sqlTrans
-                orderDataAdapt.Update(dsOrder, "OrderMaster")
+                Try
+                    ' A delete that touches no rows raises DBConcurrencyException and stops Update at
+                    ' that row. It is caught so that the HasErrors check below decides between commit
+                    ' and rollback.
+                    orderDataAdapt.Update(dsOrder, "OrderDetail")
+                Catch eCon As DBConcurrencyException
+                    ' The row keeps its error, so the check below rolls back.
+                End Try
+
                 If dsOrder.HasErrors Then
                     Dim rowerror() As DataRow
-                    rowerror = dsOrder.Tables("OrderMaster").GetErrors
-                    rowerror(0).ClearErrors()
-                    success = False
-                Else
-                    success = True
-                End If
-                orderDataAdapt = Nothing
-            End If
-
-            If success Then
-                'Delete patient
-                orderDataAdapt = New SqlDataAdapter
-                orderDataAdapt.DeleteCommand = GetPatientDeleteCommand(sqlConn)
-                orderDataAdapt.DeleteCommand.Transaction = sqlTrans
-                orderDataAdapt.Update(dsOrder, "PatientMaster")
-                If dsOrder.HasErrors Then
-                    Dim rowerror() As DataRow
-                    rowerror = dsOrder.Tables("PatientMaster").GetErrors
+                    rowerror = dsOrder.Tables("OrderDetail").GetErrors
                     rowerror(0).ClearErrors()
                     success = False
                 Else
                     success = True
                 End If
 
-
                 orderDataAdapt = Nothing
 
-            End If
-            If success Then
-                sqlTrans.Commit()
-                dsOrder.AcceptChanges()
-            Else
+                If success Then
+                    'Delete order maser
+                    orderDataAdapt = New SqlDataAdapter
+                    orderDataAdapt.DeleteCommand = GetOrderMasterDeleteCommand(sqlConn)
+                    orderDataAdapt.DeleteCommand.Transaction = sqlTrans
+                    orderDataAdapt.Update(dsOrder, "OrderMaster")
+                    If dsOrder.HasErrors Then
+                        Dim rowerror() As DataRow
+                        rowerror = dsOrder.Tables("OrderMaster").GetErrors
+                        rowerror(0).ClearErrors()
+                        success = False
+                    Else
+                        success = True
+                    End If
+                    orderDataAdapt = Nothing
+                End If
+
+                If success Then
+                    'Delete patient
+                    orderDataAdapt = New SqlDataAdapter
+                    orderDataAdapt.DeleteCommand = GetPatientDeleteCommand(sqlConn)
+                    orderDataAdapt.DeleteCommand.Transaction = sqlTrans
+                    orderDataAdapt.Update(dsOrder, "PatientMaster")
+                    If dsOrder.HasErrors Then
+                        Dim rowerror() As DataRow
+                        rowerror = dsOrder.Tables("PatientMaster").GetErrors
+                        rowerror(0).ClearErrors()
+                        success = False
+                    Else
+                        success = True
+                    End If
+
+
+                    orderDataAdapt = Nothing
+
+                End If
+                If success Then
+                    sqlTrans.Commit()
+                    dsOrder.AcceptChanges()
+                Else
+                    sqlTrans.Rollback()
+                    dsOrder.RejectChanges()
+                End If
+            Catch
+                ' A statement that throws rolls the transaction back before the error goes on.
                 sqlTrans.Rollback()
-                dsOrder.RejectChanges()
-            End If
-            sqlTrans.Dispose()
-            sqlConn.Dispose()
+                Throw
+            Finally
+                sqlTrans.Dispose()
+                sqlConn.Dispose()
+            End Try
             Return success
         End Function
 

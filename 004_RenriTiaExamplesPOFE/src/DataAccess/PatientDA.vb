@@ -40,9 +40,7 @@ Namespace DataAccess
                 sqlConn.Open()
             End If
             Dim sqlDA As SqlDataAdapter = New SqlDataAdapter
-            ' The handler fires after each row the adapter sends. Only InsertCommand is set here,
-            ' so it follows inserts only.
-            AddHandler sqlDA.RowUpdated, New SqlRowUpdatedEventHandler(AddressOf OnRowUpdated)
+            ' Each row is sent with its own PatientId, as OrderDA sends it; it is not an identity.
             sqlDA.InsertCommand = GetInsertCommand(sqlConn)
             ' Only rows in Added state are sent, since no update or delete command is set.
             sqlDA.Update(dsPatient, "PatientMaster")
@@ -130,6 +128,7 @@ Namespace DataAccess
         Private Function GetInsertCommand(ByRef sqlConn As SqlConnection) As SqlCommand
             Dim sqlCMD As SqlCommand = New SqlCommand(SQLHelper.SQLCreatePatient, sqlConn)
             sqlCMD.CommandType = CommandType.Text
+            sqlCMD.Parameters.Add(PATIENTID_PARAM, BigInt, PATIENTID_LEN, "PatientId")
             sqlCMD.Parameters.Add(PATIENTNAME_PARAM, VarChar, PATIENTNAME_LEN, "Name")
             sqlCMD.Parameters.Add(INSURANCEPROVIDER_PARAM, VarChar, INSURANCEPROVIDER_LEN, "InsuranceProvider")
             sqlCMD.Parameters.Add(PHYSICIANNAME_PARAM, VarChar, PHYSICIANNAME_LEN, "PhysicianName")

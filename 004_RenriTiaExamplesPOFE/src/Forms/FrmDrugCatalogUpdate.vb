@@ -224,7 +224,12 @@ Public Class FrmDrugCatalogUpdate
         ds.Tables("DrugMaster").Rows.Add(row)
 
         u = New DrugDA
-        blnRC = u.Create(ds)
+        Try
+            blnRC = u.Create(ds)
+        Finally
+            ' A row that was not saved leaves the data set, so no later save sends it again.
+            If Not blnRC Then row.RejectChanges()
+        End Try
         If blnRC Then
             MsgBox("Drug Created Successfully")
             Initializer()
@@ -286,6 +291,7 @@ Public Class FrmDrugCatalogUpdate
             MsgBox("Drug Deleted Successfully")
             Initializer()
         Else
+            curRow.RejectChanges()
             MsgBox("Drug Deletion Failed")
         End If
     End Sub

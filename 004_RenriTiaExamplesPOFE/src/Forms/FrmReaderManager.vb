@@ -155,8 +155,8 @@ Public Class FrmReaderManager
                 lvwItem.BackColor = Color.White
             Next
 
-            ' if the row is not deleted, then add to the list
-            If row.RowState <> DataRowState.Deleted Then
+            ' if the row is there and not deleted, then add to the list
+            If Not row Is Nothing AndAlso row.RowState <> DataRowState.Deleted Then
                 Dim lvi As ListViewItem = New ListViewItem(Convert.ToString(row("DetailId")))
                 lvi.SubItems.Add(Convert.ToString(row(QTY_NM)))
                 lvi.SubItems.Add(Convert.ToString(row(DISP_NM)))

@@ -248,15 +248,14 @@ Namespace POFECommon
                                 byteValues = New ArrayList()
                                 Do
                                     ' paramValue is typed Object, so these string calls are
-                                    ' late-bound. Tokens split on one space or comma; a separator
-                                    ' at position 0 is not a split point, so " 2" after "1," is
-                                    ' trimmed and parsed as one token. Example: "0x1A,0x2B 3Ch"
-                                    ' gives bytes 26, 43 and 60.
+                                    ' late-bound. Tokens split on a space or comma; the separators
+                                    ' after a token go with it, so "1, 2, 3" gives 1, 2 and 3.
+                                    ' Example: "0x1A,0x2B 3Ch" gives bytes 26, 43 and 60.
                                     paramFoundPos = paramValue.IndexOfAny(New Char() {" "c, ","c})
                                     hexString = CType(paramValue, String)
                                     If paramFoundPos > 0 Then
                                         hexString = paramValue.Substring(0, paramFoundPos)
-                                        paramValue = paramValue.Substring(paramFoundPos + 1)
+                                        paramValue = paramValue.Substring(paramFoundPos + 1).TrimStart(New Char() {" "c, ","c})
                                     End If
 
                                     hexString = hexString.Trim()
@@ -393,9 +392,9 @@ Namespace POFECommon
         Public Shared Function RegisterReaderEvents(ByVal mReader As IRFIDReader) As Boolean
             Try
                 If Not mReader Is Nothing Then
-                    ' One Shared field holds the handler. A later registration replaces the
-                    ' reference that UnregisterReaderEvents removes.
-                    readerEventHandler = RenriTia.RFID.EventWrapper.Create(New RenriTia.RFID.RFIDReaderEventHandler(AddressOf HandlerOne))
+                    ' One Shared handler serves every reader, so UnregisterReaderEvents removes the
+                    ' one each reader was given.
+                    If readerEventHandler Is Nothing Then readerEventHandler = RenriTia.RFID.EventWrapper.Create(New RenriTia.RFID.RFIDReaderEventHandler(AddressOf HandlerOne))
 
                     ' Only the ReceivedNext notification is subscribed. Unregistering removes all
                     ' four kinds with the same handler.
@@ -440,7 +439,6 @@ Namespace POFECommon
                 mReader.RemoveReaderEventReceivedHandler(readerEventHandler)
                 mReader.RemoveReaderEventReceivedNextHandler(readerEventHandler)
                 mReader.RemoveReaderEventExceptionHandler(readerEventHandler)
-                readerEventHandler = Nothing
 
                 Return True
             End If
@@ -481,7 +479,8 @@ Namespace POFECommon
                 End If
             Next
 
-            resultString = sbAddrBytes & hexStringWithSep & " " & sbRestBytes
+            ' One space goes between the parts; an empty part adds none.
+            resultString = (sbAddrBytes & " " & hexStringWithSep & " " & sbRestBytes).Trim()
 
             Return resultString
         End Function

@@ -270,31 +270,31 @@ Namespace POFECommon
 					' the queue.
 					Dim row As DataRow
 
-					If row Is Nothing Then
-						orderQueue.Dequeue(row)
-					End If
-					Dim detId As Long = CLng(Convert.ToString(row("DetailId")))
-					Dim disp As String = Convert.ToString(row("Dispenser"))
-					Dim status As String = Convert.ToString(row("Status"))
-
-					Dim dsRow As DataRow = dsReadOrder.Tables("ReadOrder").Rows.Find(detId)
-					dsRow("Status") = "B"
-
-					If New OrderDA().ModifyOrderDetailStatus(detId, "B") Then
-						dsRow.AcceptChanges()
-					Else
-						dsRow.RejectChanges()
-					End If
-					RaiseEvent removeQDataEventHandler(detId)
-
 					Try
+						If row Is Nothing Then
+							orderQueue.Dequeue(row)
+						End If
+						Dim detId As Long = CLng(Convert.ToString(row("DetailId")))
+						Dim disp As String = Convert.ToString(row("Dispenser"))
+						Dim status As String = Convert.ToString(row("Status"))
+
+						Dim dsRow As DataRow = dsReadOrder.Tables("ReadOrder").Rows.Find(detId)
+						dsRow("Status") = "B"
+
+						If New OrderDA().ModifyOrderDetailStatus(detId, "B") Then
+							dsRow.AcceptChanges()
+						Else
+							dsRow.RejectChanges()
+						End If
+						RaiseEvent removeQDataEventHandler(detId)
+
 						Dim writeString As String = CreateWriteString(detId, disp, "B")
 
-						hashParam1 = New RFIDReaderOperations().WriteToTag(readerId1, writeString, "0", "12", "3000", Nothing)
+						Dim writeResult As Hashtable = New RFIDReaderOperations().WriteToTag(readerId1, writeString, "0", "12", "3000", Nothing)
 						' Any "ErrorDescription" key in the result hash counts as failure. An
 						' empty result hash leaves isSuccess False.
 						Dim isSuccess As Object = False
-						Dim writeEnum As IDictionaryEnumerator = hashParam1.GetEnumerator
+						Dim writeEnum As IDictionaryEnumerator = writeResult.GetEnumerator
 						Do While writeEnum.MoveNext
 							Dim writeEntry As DictionaryEntry = writeEnum.Current
 							If Convert.ToString(writeEntry.Key) = "ErrorDescription" Then
@@ -392,10 +392,10 @@ Namespace POFECommon
 										Dim quantity As Single = Convert.ToSingle(dsRow("Quantity"))
 										Dim writeString As String = CreateWriteString(CType(detIdString, Long), CType(disp, String), "C", quantity)
 
-										hashParam2 = New RFIDReaderOperations().WriteToTag(readerId2, writeString, "0", "17", "3000", Nothing)
+										Dim writeResult As Hashtable = New RFIDReaderOperations().WriteToTag(readerId2, writeString, "0", "17", "3000", Nothing)
 
 										Dim isSuccess As Object = False
-										Dim writeEnum As IDictionaryEnumerator = hashParam2.GetEnumerator
+										Dim writeEnum As IDictionaryEnumerator = writeResult.GetEnumerator
 										Do While writeEnum.MoveNext
 											Dim writeEntry As DictionaryEntry = writeEnum.Current
 											If Convert.ToString(writeEntry.Key) = "ErrorDescription" Then
@@ -500,10 +500,10 @@ Namespace POFECommon
 										Dim quantity As Single = Convert.ToSingle(dsRow("Quantity"))
 										Dim writeString As String = CreateWriteString(CType(detIdString, Long), CType(disp, String), "C", quantity)
 
-										hashParam3 = New RFIDReaderOperations().WriteToTag(readerId3, writeString, "0", "17", "3000", Nothing)
+										Dim writeResult As Hashtable = New RFIDReaderOperations().WriteToTag(readerId3, writeString, "0", "17", "3000", Nothing)
 
 										Dim isSuccess As Object = False
-										Dim writeEnum As IDictionaryEnumerator = hashParam3.GetEnumerator
+										Dim writeEnum As IDictionaryEnumerator = writeResult.GetEnumerator
 										Do While writeEnum.MoveNext
 											Dim writeEntry As DictionaryEntry = writeEnum.Current
 											If Convert.ToString(writeEntry.Key) = "ErrorDescription" Then
@@ -624,8 +624,8 @@ Namespace POFECommon
 										Dim newStatus As String = "V"
 										Dim writeString As String = CreateWriteString(CType(detIdString, Long), CType(disp, String), newStatus, originalQty)
 
-										hashParam4 = New RFIDReaderOperations().WriteToTag(readerId4, writeString, "0", "17", "3000", Nothing)
-										Dim writeEnum As IDictionaryEnumerator = hashParam4.GetEnumerator
+										Dim writeResult As Hashtable = New RFIDReaderOperations().WriteToTag(readerId4, writeString, "0", "17", "3000", Nothing)
+										Dim writeEnum As IDictionaryEnumerator = writeResult.GetEnumerator
 										Do While writeEnum.MoveNext
 											Dim writeEntry As DictionaryEntry = writeEnum.Current
 											If Convert.ToString(writeEntry.Key) = "ErrorDescription" Then
