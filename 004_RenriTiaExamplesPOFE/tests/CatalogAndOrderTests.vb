@@ -67,6 +67,23 @@ Public Class CatalogAndOrderTests
     End Sub
 
     <Fact>
+    Public Sub AnOrderWhoseLineIsAlreadyGoneIsNotDeleted()
+        Dim first As String = Unique("Dr1"), second As String = Unique("Dr2")
+        NewDrug(first, "A", "10")
+        NewDrug(second, "A", "10")
+        Dim patient As String = Unique("")
+        Assert.Equal("New Order Created", NewOrder(patient, first, "5", second, "2"))
+        Dim order As Long = OrderOf(patient)
+        Dim form As Form = Main.ActiveMdiChild
+        SelectItem(form, "lvwOrderDetail", order.ToString())
+        Scalar("DELETE FROM OrderDetail WHERE OrderId = @p0 AND Quantity = 5", order)
+        Click(form, "cmdDelete")
+        Assert.Equal("Order Delete Failed", boxes.Last)
+        Assert.Equal(order, CLng(Scalar("SELECT OrderId FROM OrderMaster WHERE OrderId = @p0", order)))
+        Assert.Equal(second & ":2", Lines(order))
+    End Sub
+
+    <Fact>
     Public Sub AnOrderWithoutPatientIdIsRefused()
         Dim drug As String = Unique("Dr")
         NewDrug(drug, "A", "10")
