@@ -453,8 +453,8 @@ namespace RenriTia.Tools.FilterWSClient{
 
         /// <summary>
         /// Runs on the poll thread until it is aborted. Each pass refreshes the status, then prints
-        /// a header with the poll count and local time, then prints every returned tag. Any
-        /// exception, not only the abort, ends polling with no message.
+        /// a header with the poll count and local time, then prints every returned tag. Any other
+        /// exception than the abort ends polling too; the window then says why and clears Poll Data.
         /// </summary>
         private void WSPollData()
         {
@@ -507,7 +507,7 @@ namespace RenriTia.Tools.FilterWSClient{
 
                     RenriTia.Tools.FilterWSClient.WSFilter.TagOutParameters outTags = _objFiltrService.PollTagData(_clientID,inPollTag);
                     // A null tags array makes the foreach throw, and the catch below then ends
-                    // polling.
+                    // polling with its message.
                     RenriTia.Tools.FilterWSClient.WSFilter.RFIDWSTag[] tags         = outTags.tags;
                     Invoke((MethodInvoker)delegate {
  
@@ -646,8 +646,14 @@ namespace RenriTia.Tools.FilterWSClient{
                     Thread.Sleep(7000);    //delay for some milisecond
                 }
             }
-            catch ( Exception )
-            {}
+            catch ( Exception ex )
+            {
+                if (!(ex is ThreadAbortException) && IsHandleCreated && !IsDisposed)
+                    BeginInvoke((MethodInvoker)delegate {
+                        richTbResponse.Text += "\r\nPolling stopped: " + ex.Message + "\r\n";
+                        chkbPollData.Checked = false;
+                    });
+            }
         }
 
         #endregion

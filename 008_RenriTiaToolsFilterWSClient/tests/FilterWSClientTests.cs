@@ -162,6 +162,20 @@ namespace FilterWSClient.Tests
 			Assert.Empty(screen.Messages);
 		}
 
+		[Fact]
+		public void APollThatFailsStopsPollingAndSaysWhy()
+		{
+			Menu(Filter("DockDoor"), "Register");
+			string clientID = Filter("DockDoor").Nodes[0].Text;
+			frmFilter window = (frmFilter)Sessions[clientID];
+			RichTextBox tags = Screen.Get<RichTextBox>(window, "richTbResponse");
+			Assert.True(Screen.WaitFor(() => tags.Text.Contains("E0070000A1B2C301")), tags.Text);
+			new RFIDFilterServiceService().StopFilter(clientID);
+			Assert.True(Screen.WaitFor(() => !window.CheckPollData.Checked), tags.Text);
+			Assert.Contains("Polling stopped: ", tags.Text);
+			Assert.Contains("has no session", tags.Text);
+		}
+
 		private static System.Threading.Thread Thread(frmFilter window)
 		{
 			return Screen.Get<System.Threading.Thread>(window, "_tPollData");

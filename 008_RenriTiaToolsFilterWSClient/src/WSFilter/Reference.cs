@@ -111,11 +111,7 @@ namespace RenriTia.Tools.FilterWSClient.WSFilter {
             return ((bool)(results[0]));
         }
         
-        /// <summary>
-        /// The SOAP action is named TagOutParameters while the method is PollTagData; the wire name
-        /// is what the service dispatches on.
-        /// </summary>
-        [System.Web.Services.Protocols.SoapRpcMethodAttribute("urn:rfidsdk.example/rfidfilterservice#TagOutParameters", RequestNamespace="http://schemas.microsoft.com/clr/nsassem/RenriTia.RFIDWebServices.RFIDFilterService." +
+        [System.Web.Services.Protocols.SoapRpcMethodAttribute("urn:rfidsdk.example/rfidfilterservice#PollTagData", RequestNamespace="http://schemas.microsoft.com/clr/nsassem/RenriTia.RFIDWebServices.RFIDFilterService." +
             "RFIDFilterService/RFIDFilterService", ResponseNamespace="http://schemas.microsoft.com/clr/nsassem/RenriTia.RFIDWebServices.RFIDFilterService." +
             "RFIDFilterService/RFIDFilterService")]
         [return: System.Xml.Serialization.SoapElementAttribute("return")]
