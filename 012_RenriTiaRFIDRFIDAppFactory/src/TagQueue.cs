@@ -120,11 +120,9 @@ namespace RenriTia.RFID.RFIDAppFactory
 		public DataLossEventHandler dataLossHandlerDel;
 		public ConnectionInfo( string connectionID, bool isOverWritten, int readIndex )
 		{
-			// The arguments are ignored, so every new ConnectionInfo starts with a null ID, no
-			// overwrite and read index 0.
-			this.connectionID = null;
-			this.isOverWritten = false;
-			this.readIndex = 0;
+			this.connectionID = connectionID;
+			this.isOverWritten = isOverWritten;
+			this.readIndex = readIndex;
 			this.dataLossHandlerDel = null;
 		}
 	} //ConnectionInfo
@@ -294,8 +292,7 @@ namespace RenriTia.RFID.RFIDAppFactory
 			status = Status.Success;
 			for( int i = 0; i < noOfTags; i++ )
 			{
-				// Always reads at the readIndex captured at entry, because CI is a copy and is not
-				// reloaded after increaseReadIndex.
+				// Reads at CI's read index, which increaseReadIndex moves on and stores.
 				TAGWrapper tag = GetTag(out status, CI.readIndex, System.Threading.Timeout.Infinite );
 				//if error encountered, return null for error in decode process
 				if(  status == Status.Error )
@@ -314,9 +311,9 @@ namespace RenriTia.RFID.RFIDAppFactory
 						break; // break out
 					} //if
 					
-					//increase read index
-					if( !abortGetTags )
-						increaseReadIndex();
+					//increase read index, only past a tag that was read
+					if( !abortGetTags && status == Status.Success )
+						increaseReadIndex(conID, ref CI);
 				} //else
 			}//for
 			return( tags );
@@ -387,10 +384,10 @@ namespace RenriTia.RFID.RFIDAppFactory
 					break;
 				}//if
 				
-				//increase read index
-				if(!abortGetTags)
+				//increase read index, only past a tag that was read
+				if(!abortGetTags && status == Status.Success)
 				{
-					increaseReadIndex();
+					increaseReadIndex(conID, ref CI);
 				} //if
 			}//for
 			return( tags );
@@ -484,8 +481,10 @@ namespace RenriTia.RFID.RFIDAppFactory
 	/// </summary>
 	public partial class TagQueue
 	{
-		private void increaseReadIndex()
+		private void increaseReadIndex(string conID, ref ConnectionInfo CI)
 		{
+			CI.readIndex = (CI.readIndex + 1) % capacity;
+			CIHash[conID] = CI;
 		}
 	}
 } //namespace RenriTia.RFID.RFIDAppFactory
