@@ -432,13 +432,13 @@ Public Class MainForm
 
                             Do
                                 ' Tokens are split on a space or a comma, one token per pass; the
-                                ' separators after a token go with it, so "1, 2" gives 1 and 2.
+                                ' spaces after a separator go with it, so "1, 2" gives 1 and 2.
                                 lSepertorIndex = inputParameter.IndexOfAny(New Char() {" "c, ","c})
                                 lInput = inputParameter
 
                                 If lSepertorIndex > 0 Then
                                     lInput = inputParameter.Substring(0, lSepertorIndex)
-                                    inputParameter = inputParameter.Substring(lSepertorIndex + 1).TrimStart(New Char() {" "c, ","c})
+                                    inputParameter = inputParameter.Substring(lSepertorIndex + 1).TrimStart(" "c)
 
                                 End If
                                 lInput = lInput.Trim

@@ -304,15 +304,14 @@ namespace ReaderManager
                             string strBytes;
                             do
                             {
-                                // Splits on the first space or comma. When the separator is at
-                                // position 0, ndx is 0, so the loop stops and the whole rest of
-                                // the string goes to Convert.ToByte.
+                                // Splits on the first space or comma; the spaces after a separator
+                                // go with it, so "1, 2, 3" gives 1, 2 and 3.
                                 ndx = input.IndexOfAny(new char[] { ' ', ',' });
                                 strBytes = input;
                                 if (ndx > 0)
                                 {
                                     strBytes = input.Substring(0, ndx);
-                                    input = input.Substring(ndx + 1);
+                                    input = input.Substring(ndx + 1).TrimStart(' ');
                                 }
                                 strBytes = strBytes.Trim();
                                 int radix = 10;

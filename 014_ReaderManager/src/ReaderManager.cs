@@ -276,8 +276,10 @@ namespace ReaderManager
 		//disconnects (deletes) reader using factory
         public bool DisconnectReader( RenriTia.RFID.IRFIDReaderFactory readerFactory, string ReaderID )
         {
-            // This deletes only through the factory and does not clear mReader or unregister
-            // events, so ToString still reports the reader as connected.
+            // The events come off and mReader is cleared, so ToString no longer reports the
+            // reader as connected.
+            UnregisterReaderEvents();
+            mReader = null;
             readerFactory.DeleteReader(ReaderID);
             return true;
         }
@@ -366,17 +368,15 @@ namespace ReaderManager
 
                             do
                             {
-                                // Values are separated by one space or comma. Splitting only
-                                // happens when the separator is past position 0, so a leading
-                                // separator ends the loop and the whole rest is parsed as one
-                                // value, which fails. Two separators in a row leave an empty piece
-                                // that Convert.ToByte rejects.
+                                // Values are separated by a space or comma; the spaces after a
+                                // separator go with it, so "1, 2" gives 1 and 2. Two separators
+                                // in a row leave a piece that Convert.ToByte rejects.
                                 index = cmdParamInput.IndexOfAny(new char[] { ' ', ',' });
                                 string substr = cmdParamInput;
                                 if (index > 0)
                                 {
                                     substr = cmdParamInput.Substring(0, index);
-                                    cmdParamInput = cmdParamInput.Substring(index + 1);
+                                    cmdParamInput = cmdParamInput.Substring(index + 1).TrimStart(' ');
                                 }
                                 substr = substr.Trim();
                                 int hexOrInt = 10;

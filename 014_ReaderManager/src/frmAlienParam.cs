@@ -232,9 +232,9 @@ namespace ReaderManager
 					try
 					{
 						// The result is discarded; this only checks the port parses as a 16-bit
-						// signed value, so text above 32767 or non-numeric lands in the catch as
-						// an invalid port.
-						Convert.ToInt16(this.txtParamValue2.Text.ToString());
+						// unsigned value, so text above 65535, negative or non-numeric lands in the
+						// catch as an invalid port.
+						Convert.ToUInt16(this.txtParamValue2.Text.ToString());
 						// Runs inside the try, so an exception thrown by NotUsedIP is also
 						// reported as an invalid port number.
 						if(!GlobalParam.NotUsedIP(this.txtParamValue1.Text.Trim(), this.txtParamValue2.Text.Trim()))

@@ -73,9 +73,9 @@ namespace ReaderManager
 				}
 				try
 				{
-					// Parse result is discarded; a port above 32767 or non-numeric text throws and
-					// is reported as invalid.
-					Convert.ToInt16(this.txtParamValue2.Text.ToString());
+					// Parse result is discarded; a port above 65535, negative or non-numeric text
+					// throws and is reported as invalid.
+					Convert.ToUInt16(this.txtParamValue2.Text.ToString());
 					// Inside the try, so a failure here also shows the invalid-port message.
 					if(!GlobalParam.NotUsedIP(this.txtParamValue1.Text.Trim(), this.txtParamValue2.Text.Trim()))
 					{

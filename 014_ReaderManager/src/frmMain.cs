@@ -347,6 +347,9 @@ namespace ReaderManager
 			{
 				pt.X = e.X;
 				pt.Y = e.Y;
+				// The popup acts on the node under the mouse.
+				if(tvwReaders.GetNodeAt(pt) != null)
+					tvwReaders.SelectedNode = tvwReaders.GetNodeAt(pt);
 				mnuPopup.Show(tvwReaders,pt);
 			} // if
 		}

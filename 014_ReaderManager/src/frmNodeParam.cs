@@ -232,10 +232,8 @@ namespace ReaderManager
 				GlobalParam.TempGateway = txtParamValue1.Text.Trim();
 				GlobalParam.TempNode = Node;
 
-				// The raw, untrimmed text is written here while the trimmed gateway is kept in
-				// TempGateway, so surrounding spaces reach the node settings.
-				GlobalParam.ChangeXMLTagVaue(ref GlobalParam.xmlFileNodes,"MuxReaderId", txtParamValue1.Text);
-				GlobalParam.ChangeXMLTagVaue(ref GlobalParam.xmlFileNodes,"NodeNo", txtParamValue2.Text);
+				GlobalParam.ChangeXMLTagVaue(ref GlobalParam.xmlFileNodes,"MuxReaderId", txtParamValue1.Text.Trim());
+				GlobalParam.ChangeXMLTagVaue(ref GlobalParam.xmlFileNodes,"NodeNo", txtParamValue2.Text.Trim());
 				GlobalParam.ChangeXMLTagVaue(ref GlobalParam.xmlFileNodes,"ABXProtocol", cboProtocols.Text.Trim());
 				GlobalParam.ChangeXMLTagVaue(ref GlobalParam.xmlFileNodes,"TagType", cboTagType.Text.Trim());
 

@@ -554,12 +554,12 @@ namespace ReaderManager
                                     if (errorcode != null)
                                     {
                                         object oecode = ht[errorcode];
-                                        s = "Error Code : " + oecode.ToString() + "\r\n";
+                                        s += "Error Code : " + oecode.ToString() + "\r\n";
                                     }
                                     if (errordesc != null)
                                     {
                                         string errdesc = (string)ht[errordesc];
-                                        s = "Error Description : " + errdesc + "\r\n";
+                                        s += "Error Description : " + errdesc + "\r\n";
                                     }
                                 }
                             }
@@ -655,9 +655,13 @@ namespace ReaderManager
                                 //hold the bytes visited
                                 ArrayList arrByteList = new ArrayList();
                                 string s;
-                                // Splits the text on single commas or spaces, one token per pass.
-                                // An empty token, as in "1,,2" or a trailing comma, fails the
-                                // length check below and rejects the whole field.
+                                // An optional byte list left blank is left out.
+                                if (rpInfo.IsOptional && param.Trim().Length == 0)
+                                    continue;
+                                // Splits the text on commas or spaces, one token per pass; the
+                                // spaces after a separator go with it, so "1, 2" gives 1 and 2. An
+                                // empty token, as in "1,,2" or a trailing comma, fails the length
+                                // check below and rejects the whole field.
                                 do
                                 {
                                     pos = param.IndexOfAny(new char[] { ' ', ',' });
@@ -665,7 +669,7 @@ namespace ReaderManager
                                     if (pos != -1)
                                     {
                                         s = param.Substring(0, pos);
-                                        param = param.Substring(pos + 1);
+                                        param = param.Substring(pos + 1).TrimStart(' ');
                                     }
                                     s = s.Trim();
                                     int b = 10;

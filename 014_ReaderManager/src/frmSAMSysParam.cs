@@ -280,10 +280,9 @@ namespace ReaderManager
                     // port number check
                     try
                     {
-                        // Convert.ToInt16 accepts only -32768 to 32767, so ports above 32767 fail
-                        // here and are reported as invalid; negative numbers and zero pass this
-                        // check. The result is not kept.
-                        int iPort = System.Convert.ToInt16(txtParamValue2.Text.ToString());
+                        // Convert.ToUInt16 accepts only 0 to 65535, so other numbers fail here and
+                        // are reported as invalid. The result is not kept.
+                        int iPort = System.Convert.ToUInt16(txtParamValue2.Text.ToString());
                         // check for used ip and port pair
                         if (!GlobalParam.NotUsedIP(txtParamValue1.Text.Trim(), txtParamValue2.Text.Trim()))
                         {

@@ -181,7 +181,7 @@ namespace ReaderManager.Tests
 			Field("<Tag serial=\"E0070000ABCD0014\" type=\"EMSLRP\" reader=\"READER00001\" />");
 			RichTextBox output;
 			Action<string, string[]> proceed = OpenReaderWindow(out output);
-			proceed("Write Tag Data", new[] { "2", "3", "0x41 0x42 0x43", "3000" });
+			proceed("Write Tag Data", new[] { "2", "3", "0x41, 0x42 0x43", "3000" });
 			Assert.True(Screen.WaitFor(() => output.Text.Contains("Response received")), output.Text);
 			Assert.Contains("Command sent", output.Text);
 			proceed("Read Tag Data", new[] { "0", "6", "3000" });

@@ -248,14 +248,14 @@ Namespace POFECommon
                                 byteValues = New ArrayList()
                                 Do
                                     ' paramValue is typed Object, so these string calls are
-                                    ' late-bound. Tokens split on a space or comma; the separators
-                                    ' after a token go with it, so "1, 2, 3" gives 1, 2 and 3.
+                                    ' late-bound. Tokens split on a space or comma; the spaces
+                                    ' after a separator go with it, so "1, 2, 3" gives 1, 2 and 3.
                                     ' Example: "0x1A,0x2B 3Ch" gives bytes 26, 43 and 60.
                                     paramFoundPos = paramValue.IndexOfAny(New Char() {" "c, ","c})
                                     hexString = CType(paramValue, String)
                                     If paramFoundPos > 0 Then
                                         hexString = paramValue.Substring(0, paramFoundPos)
-                                        paramValue = paramValue.Substring(paramFoundPos + 1).TrimStart(New Char() {" "c, ","c})
+                                        paramValue = paramValue.Substring(paramFoundPos + 1).TrimStart(" "c)
                                     End If
 
                                     hexString = hexString.Trim()
