@@ -133,18 +133,17 @@ namespace RenriTia.Application.ListnerApplication
                 sTime = string.Empty;
                 lTicks = 0;
 
-                sTagSN = string.Empty;
-                sVendorName = string.Empty;
-                sTagName = string.Empty;
-                sTagDesc = string.Empty;
-                bytesTagData = null;
-                xmlTagData = string.Empty;
-
                 foreach (TAGWrapper tWrap in wsTags)
                 {
-                    // Filter and tag fields change only when the incoming value is non-empty, so
-                    // within one batch an empty value keeps the previous tag's value rather than
-                    // clearing it.
+                    // The tag fields start empty for each tag; the filter fields change only when
+                    // the incoming value is non-empty.
+                    sTagSN = string.Empty;
+                    sVendorName = string.Empty;
+                    sTagName = string.Empty;
+                    sTagDesc = string.Empty;
+                    bytesTagData = null;
+                    xmlTagData = string.Empty;
+
                     if ((tWrap.filterId != null) && (!tWrap.filterId.Equals(string.Empty)))
                         sFilterID = tWrap.filterId;
 
@@ -320,12 +319,14 @@ namespace RenriTia.Application.ListnerApplication
             }
             catch (SqlException sqlEx)
             {
-                // Only a missing table is rethrown from a SqlException; every other SQL error is
-                // absorbed here and the row is skipped without a message.
+                // A missing table is named as such; every other SQL error goes on with its message,
+                // and the caller reports the row as failed.
                 if (sqlEx.Message.Trim().StartsWith("Invalid object name"))
                     throw new GenericAppException(
                         string.Format("[CDataBaseListnerApp::InsertFilterEvtData] Table Name specified is not found. {0}", sqlEx.Message)
                         );
+                throw new GenericAppException(
+                    string.Format("[CDataBaseListnerApp::InsertFilterEvtData] {0}", sqlEx.Message));
             }
             catch (Exception ex)
             {

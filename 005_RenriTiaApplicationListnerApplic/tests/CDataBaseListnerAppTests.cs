@@ -68,6 +68,49 @@ namespace DataBaseListnerApp.Tests
 			}
 		}
 
+		private static object Scalar(string sql, string serial)
+		{
+			using (SqlConnection c = new SqlConnection(Connection))
+			{
+				c.Open();
+				SqlCommand cmd = new SqlCommand(sql, c);
+				cmd.Parameters.AddWithValue("@sn", serial);
+				return cmd.ExecuteScalar();
+			}
+		}
+
+		private static TAGWrapper Tag(string serial)
+		{
+			TAGWrapper tag = new TAGWrapper();
+			tag.tagSerialNo = serial;
+			tag.filterId = tag.filterName = "DockDoor";
+			tag.readerId = tag.readerName = "READER00001";
+			tag.antennaId = tag.antennaName = tag.vendorName = tag.tagName = tag.EPCTagURN = "1";
+			return tag;
+		}
+
+		[Fact]
+		public void EachTagOfABatchIsStoredWithItsOwnFields()
+		{
+			string first = "B1" + DateTime.Now.Ticks, second = "B2" + DateTime.Now.Ticks;
+			TAGWrapper tag = Tag(first);
+			tag.description = "First";
+			tag.tagData = new byte[48];
+			CListnerAppBase listener = new CDataBaseListnerApp();
+			try
+			{
+				listener.Start();
+				listener.EvtDataHandler(new[] { tag, Tag(second) });
+			}
+			finally
+			{
+				listener.Stop();
+			}
+			Assert.Equal("First", Scalar("SELECT Description FROM FilterEventData WHERE TagSN = @sn", first));
+			Assert.Equal("", Scalar("SELECT Description FROM FilterEventData WHERE TagSN = @sn", second));
+			Assert.Equal(1L, Convert.ToInt64(Scalar("SELECT LENGTH(TagDataBytes) FROM FilterEventData WHERE TagSN = @sn", second)));
+		}
+
 		[Fact]
 		public void AFilterPortInUseIsReportedAndTheLogIsLetGo()
 		{
