@@ -156,6 +156,8 @@ namespace EMSGatewayExample
                     return false;
                 }
             }
+            else
+                selInt = max; // the end of the input picks the last choice, Exit
             return true;
         }
 
