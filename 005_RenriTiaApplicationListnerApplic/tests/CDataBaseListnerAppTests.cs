@@ -33,16 +33,21 @@ namespace DataBaseListnerApp.Tests
 			Environment.CurrentDirectory = previousFolder;
 		}
 
-		private static int Rows(string serial)
+		private static object Scalar(string sql, string serial)
 		{
 			using (SqlConnection c = new SqlConnection(Connection))
 			{
 				c.Open();
-				SqlCommand cmd = new SqlCommand("SELECT COUNT(*) FROM FilterEventData WHERE TagSN = @sn AND FilterID = 'DockDoor'"
-					+ " AND ReaderID = 'READER00001' AND TagName = 'EMSLRPTag' AND LENGTH(TagDataBytes) = 48", c);
+				SqlCommand cmd = new SqlCommand(sql, c);
 				cmd.Parameters.AddWithValue("@sn", serial);
-				return Convert.ToInt32(cmd.ExecuteScalar());
+				return cmd.ExecuteScalar();
 			}
+		}
+
+		private static int Rows(string serial)
+		{
+			return Convert.ToInt32(Scalar("SELECT COUNT(*) FROM FilterEventData WHERE TagSN = @sn AND FilterID = 'DockDoor'"
+				+ " AND ReaderID = 'READER00001' AND TagName = 'EMSLRPTag' AND LENGTH(TagDataBytes) = 48", serial));
 		}
 
 		[Fact]
@@ -65,17 +70,6 @@ namespace DataBaseListnerApp.Tests
 			finally
 			{
 				listener.Stop();
-			}
-		}
-
-		private static object Scalar(string sql, string serial)
-		{
-			using (SqlConnection c = new SqlConnection(Connection))
-			{
-				c.Open();
-				SqlCommand cmd = new SqlCommand(sql, c);
-				cmd.Parameters.AddWithValue("@sn", serial);
-				return cmd.ExecuteScalar();
 			}
 		}
 

@@ -36,7 +36,6 @@ namespace RenriTia.Application.ListnerApplication
 		private bool logTagLastTime = false;
 		private uint logTagCounter = 0;
 
-		private readonly object clientLock = new object();
 		private readonly object arrLock = new object();
 		private bool abortGetTags = false;
 				

@@ -348,8 +348,9 @@ namespace ReaderManager
 				pt.X = e.X;
 				pt.Y = e.Y;
 				// The popup acts on the node under the mouse.
-				if(tvwReaders.GetNodeAt(pt) != null)
-					tvwReaders.SelectedNode = tvwReaders.GetNodeAt(pt);
+				TreeNode node = tvwReaders.GetNodeAt(pt);
+				if(node != null)
+					tvwReaders.SelectedNode = node;
 				mnuPopup.Show(tvwReaders,pt);
 			} // if
 		}

@@ -114,17 +114,6 @@ Namespace DataAccess
 
 #Region "Private Methods"
 
-        ''' <summary>
-        ''' Reads the last identity value created on this connection and writes it into the row's
-        ''' PatientId.
-        ''' </summary>
-        Protected Shared Sub OnRowUpdated(ByVal sender As Object, ByVal e As SqlRowUpdatedEventArgs)
-            Dim cmdNewID As SqlCommand = New SqlCommand("SELECT @@IDENTITY", e.Command.Connection)
-            e.Row("PatientId") = cmdNewID.ExecuteScalar()
-            ' Without this, setting PatientId would leave the just-inserted row marked Modified.
-            e.Row.AcceptChanges()
-        End Sub
-
         Private Function GetInsertCommand(ByRef sqlConn As SqlConnection) As SqlCommand
             Dim sqlCMD As SqlCommand = New SqlCommand(SQLHelper.SQLCreatePatient, sqlConn)
             sqlCMD.CommandType = CommandType.Text
