@@ -196,7 +196,7 @@ Public Class MainForm
             Return
         End If
         Try
-            ResultOutput((str))
+            ResultOutput(str)
         Catch ex As Exception
             ErrorOutput("Error while displaying the event data " + vbCrLf + ex.Message + vbCrLf)
         End Try
@@ -423,8 +423,8 @@ Public Class MainForm
                             End If
 
                         Case "System.Byte[]"
-                            Dim lBase As Byte
-                            Dim lBase1 As Integer = 10
+                            Dim lByte As Byte
+                            Dim lBase As Integer = 10
                             Dim lInput As String
                             Dim lSepertorIndex As Integer = 0
                             Dim lByteList As ArrayList = New ArrayList()
@@ -443,27 +443,27 @@ Public Class MainForm
                                 End If
                                 lInput = lInput.Trim
 
-                                lBase1 = 10
+                                lBase = 10
                                 ' A token with "x" after its first character is parsed as base 16,
                                 ' and Convert.ToByte accepts the "0x" prefix. A trailing "h" is
                                 ' removed first. For example, "0x1F,20 0AH" gives 31, 20, 10.
                                 ' Values above 255 make Convert.ToByte throw.
                                 If lInput.IndexOfAny(New Char() {"x"c, "X"c}) > 0 Then
-                                    lBase1 = 16
+                                    lBase = 16
                                 ElseIf lInput.IndexOfAny(New Char() {"h"c, "H"c}) > 0 Then
                                     lInput = lInput.Remove(lInput.IndexOfAny(New Char() {"h"c, "H"c}), 1)
-                                    lBase1 = 16
+                                    lBase = 16
                                 End If
-                                lBase = Convert.ToByte(lInput, lBase1)
-                                lByteList.Add(lBase)
+                                lByte = Convert.ToByte(lInput, lBase)
+                                lByteList.Add(lByte)
                             Loop While lSepertorIndex > 0
 
                             ' The WRITEDATA byte count must equal the integer already stored under
-                            ' opcode 8, so that parameter has to come earlier in ParameterInfo. If
+                            ' NUMBER_OF_BYTES_TO_WRITE, so that parameter has to come earlier in ParameterInfo. If
                             ' it has not been stored yet, the lookup yields Nothing, which is read
                             ' as 0.
                             If lCmdParamInfoEle.ParamName.ToUpper() = "WRITEDATA" Then
-                                Dim lCountParam As Integer = lCommandParameters(CType(8, RFIDInParamOpCode))
+                                Dim lCountParam As Integer = lCommandParameters(RFIDInParamOpCode.NUMBER_OF_BYTES_TO_WRITE)
                                 If lByteList.Count <> lCountParam Then
                                     Throw New Exception( _
                                         "Enter " & lCountParam.ToString & " bytes." & vbCrLf)
@@ -702,7 +702,7 @@ Public Class MainForm
         lOutPut = lBegin
         Do
             'Store in number variable and also compares
-            Dim lTempIndex As Object = lCaption.LastIndexOf(lReplaceChar)
+            Dim lTempIndex As Integer = lCaption.LastIndexOf(lReplaceChar)
             If lTempIndex < 0 Then Exit Do
             If lTempIndex > 0 Then
                 lCaption = lCaption.Substring(0, lTempIndex)
