@@ -228,14 +228,11 @@ Module Common
     ''' </summary>
     Public ReadOnly Property CompanyPrefix() As String
         Get
-            Dim s As String
-
             If ssccInfo Is Nothing Then
                 SSCCDetails()
             End If
 
-            s = CType(ssccInfo("CompanyPrefix"), String)
-            Return s
+            Return CType(ssccInfo("CompanyPrefix"), String)
         End Get
     End Property
     ''' <summary>

@@ -74,7 +74,7 @@ Public Class PrintIndividualLabel
         Else
             ' -1 marks an empty weight, like one that is not a number, so ValidateData rejects it;
             ' a weight of 0 is accepted.
-            valWeight = CType(-1, Single)
+            valWeight = -1
         End If
         valSize = Me.txtDimension.Text.Trim
     End Sub

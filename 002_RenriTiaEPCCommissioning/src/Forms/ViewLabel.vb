@@ -42,9 +42,9 @@ Namespace Forms
             ' The title shows the position in the batch, e.g. "Preview Label 2 of 5".
             Me.Text = "Preview Label " & CurrentLabelNumber.ToString & " of " & NumberOfLabels.ToString
             Try
-                labelItm = CType(Common.LabelItem, LabelItem)
-                Me.lblContentDesc.Text = CType(Common.ProductDescription, String)
-                Me.lblContentName.Text = CType(Common.ProductName, String)
+                labelItm = Common.LabelItem
+                Me.lblContentDesc.Text = Common.ProductDescription
+                Me.lblContentName.Text = Common.ProductName
                 ' Appends to the designer text, so a weight of 12.5 shows as "Weight   12.5".
                 Me.lblWt.Text += "   " + Common.LabelItem.Weight.ToString
                 Me.lblDimension.Text += "   " + Common.LabelItem.Size.ToString
@@ -55,14 +55,14 @@ Namespace Forms
                 Me.lblShipToName.Text = ""
                 If Common.LabelItem.TrackNumber <> String.Empty Then
                     Me.lblTrackBolLabel.Text = "Tracking Number"
-                    Me.lblTrackBol.Text = CType(Common.LabelItem.TrackNumber, String)
+                    Me.lblTrackBol.Text = Common.LabelItem.TrackNumber
                 End If
                 ' Checked after the tracking number, so when both are set the bill of lading is
                 ' shown. With neither set, the caption keeps its designer text "Carrier" and the
                 ' value stays blank.
                 If Common.LabelItem.BillOfLanding <> String.Empty Then
                     Me.lblTrackBolLabel.Text = "BOL Number"
-                    Me.lblTrackBol.Text = CType(Common.LabelItem.BillOfLanding, String)
+                    Me.lblTrackBol.Text = Common.LabelItem.BillOfLanding
                 End If
                 Dim ds As System.Data.DataSet
                 Dim labelMasterObj As New LabelMaster
