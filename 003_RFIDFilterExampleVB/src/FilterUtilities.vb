@@ -50,11 +50,11 @@ Public Class FilterUtilities
                     log.Debug("FilterUtilities::ConnectFilter() : " & strStatus)
                 End If
             End If
-        Catch xx As Exception
+        Catch ex As Exception
             strStatus = "Unable to connect to the filter " + selectedfilterId
             connected = False
             If log.IsWarnEnabled Then
-                log.Warn("FilterUtilities::ConnectFilter() : " & strStatus, xx)
+                log.Warn("FilterUtilities::ConnectFilter() : " & strStatus, ex)
             End If
         Finally
             Call OnLocalMessage(strStatus)

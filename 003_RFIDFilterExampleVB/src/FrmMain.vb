@@ -129,18 +129,17 @@ Public Class FrmMain
             ' "rtf".
             Dim intIndex As Int32 = filename.LastIndexOf("."c)
             Dim strType As String = filename.Substring(intIndex + 1, filename.Length - (intIndex + 1))
-            Dim intType As Int32
+            Dim streamType As RichTextBoxStreamType
             Select Case strType
                 Case "rtf"
-                    intType = 0
+                    streamType = RichTextBoxStreamType.RichText
                 Case "txt"
-                    intType = 1
+                    streamType = RichTextBoxStreamType.PlainText
                 Case Else
-                    intType = 1
+                    streamType = RichTextBoxStreamType.PlainText
             End Select
-            ' RichTextBoxStreamType.RichText is 0 and PlainText is 1, so the integer maps straight
-            ' onto the enum. Any extension other than lower-case "rtf" saves as plain text.
-            rtxtOutput.SaveFile(filename, CType(intType, RichTextBoxStreamType))
+            ' Any extension other than lower-case "rtf" saves as plain text.
+            rtxtOutput.SaveFile(filename, streamType)
             MsgBox("File Successfully Saved", MsgBoxStyle.Information, MESSAGEBOX_TITLE)
         End If
     End Sub
