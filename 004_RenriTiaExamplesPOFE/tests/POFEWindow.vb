@@ -14,7 +14,7 @@ Public MustInherit Class POFEWindow
 
     Public Sub New()
         ' Each run of the program starts with its windows not yet opened.
-        For Each field As FieldInfo In GetType(FrmMain).Assembly.GetType("RenriTia.Examples.POFE.Glogal").GetFields()
+        For Each field As FieldInfo In GetType(FrmMain).Assembly.GetType("RenriTia.Examples.POFE.Global").GetFields()
             If GetType(Form).IsAssignableFrom(field.FieldType) Then field.SetValue(Nothing, Nothing)
         Next
         RenriTia.Examples.POFE.POFECommon.Common.Initializer()

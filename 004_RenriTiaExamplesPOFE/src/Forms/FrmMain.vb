@@ -14,17 +14,17 @@ Public Class FrmMain
     ''' </summary>
     Private Sub mnuDrugCatalog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                 Handles mnuDrugCatalog.Click
-        ' Each screen is kept as one instance in a Glogal field, so a second menu click reuses it
+        ' Each screen is kept as one instance in a Global field, so a second menu click reuses it
         ' instead of opening a duplicate.
-        If Glogal.instFrmDrugCatalogUpdate Is Nothing Then
-            Glogal.instFrmDrugCatalogUpdate = New FrmDrugCatalogUpdate
+        If [Global].instFrmDrugCatalogUpdate Is Nothing Then
+            [Global].instFrmDrugCatalogUpdate = New FrmDrugCatalogUpdate
             ' MdiParent is set before Show so the child opens inside this MDI container.
-            Glogal.instFrmDrugCatalogUpdate.MdiParent = Me
-            Glogal.instFrmDrugCatalogUpdate.Show()
+            [Global].instFrmDrugCatalogUpdate.MdiParent = Me
+            [Global].instFrmDrugCatalogUpdate.Show()
         Else
             ' Show redisplays a hidden child, and BringToFront raises it above the other children.
-            Glogal.instFrmDrugCatalogUpdate.Show()
-            Glogal.instFrmDrugCatalogUpdate.BringToFront()
+            [Global].instFrmDrugCatalogUpdate.Show()
+            [Global].instFrmDrugCatalogUpdate.BringToFront()
         End If
     End Sub
 
@@ -33,13 +33,13 @@ Public Class FrmMain
     ''' </summary>
     Private Sub mnuOrderEntry_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                 Handles mnuOrderEntry.Click
-        If Glogal.instFrmOrderUpdate Is Nothing Then
-            Glogal.instFrmOrderUpdate = New FrmOrderUpdate
-            Glogal.instFrmOrderUpdate.MdiParent = Me
-            Glogal.instFrmOrderUpdate.Show()
+        If [Global].instFrmOrderUpdate Is Nothing Then
+            [Global].instFrmOrderUpdate = New FrmOrderUpdate
+            [Global].instFrmOrderUpdate.MdiParent = Me
+            [Global].instFrmOrderUpdate.Show()
         Else
-            Glogal.instFrmOrderUpdate.Show()
-            Glogal.instFrmOrderUpdate.BringToFront()
+            [Global].instFrmOrderUpdate.Show()
+            [Global].instFrmOrderUpdate.BringToFront()
         End If
     End Sub
 
@@ -49,29 +49,29 @@ Public Class FrmMain
     Private Sub mnuOrderManager_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                 Handles mnuOrderManager.Click
         '打开详情页
-        If Glogal.instFrmOrderManager Is Nothing Then
-            Glogal.instFrmOrderManager = New FrmOrderManager
-            Glogal.instFrmOrderManager.MdiParent = Me
-            Glogal.instFrmOrderManager.Show()
+        If [Global].instFrmOrderManager Is Nothing Then
+            [Global].instFrmOrderManager = New FrmOrderManager
+            [Global].instFrmOrderManager.MdiParent = Me
+            [Global].instFrmOrderManager.Show()
         Else
-            Glogal.instFrmOrderManager.Show()
-            Glogal.instFrmOrderManager.BringToFront()
+            [Global].instFrmOrderManager.Show()
+            [Global].instFrmOrderManager.BringToFront()
         End If
     End Sub
 
     Private Sub mnuVwDrugCatalog_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                 Handles mnuVwDrugCatalog.Click
         '打开详情页
-        If Glogal.insFrmViewDrug Is Nothing Then
+        If [Global].insFrmViewDrug Is Nothing Then
             ' The drug and order listings share FrmViewData, told apart by DataType and held in
             ' separate fields, so both can be open at once.
-            Glogal.insFrmViewDrug = New RenriTia.Examples.POFE.Forms.FrmViewData(RenriTia.Examples.POFE.POFECommon.Common.DataType.DRUG)
-            Glogal.insFrmViewDrug.MdiParent = Me
-            Glogal.insFrmViewDrug.Show()
+            [Global].insFrmViewDrug = New RenriTia.Examples.POFE.Forms.FrmViewData(RenriTia.Examples.POFE.POFECommon.Common.DataType.DRUG)
+            [Global].insFrmViewDrug.MdiParent = Me
+            [Global].insFrmViewDrug.Show()
 
         Else
-            Glogal.insFrmViewDrug.Show()
-            Glogal.insFrmViewDrug.BringToFront()
+            [Global].insFrmViewDrug.Show()
+            [Global].insFrmViewDrug.BringToFront()
         End If
     End Sub
 
@@ -82,14 +82,14 @@ Public Class FrmMain
         Try
             ' Only this screen wraps opening in Try, so a failure shows as a message box instead
             ' of propagating.
-            If Glogal.insFrmReaderManager Is Nothing Then
-                Glogal.insFrmReaderManager = New FrmReaderManager
-                Glogal.insFrmReaderManager.MdiParent = Me
-                Glogal.insFrmReaderManager.Show()
+            If [Global].insFrmReaderManager Is Nothing Then
+                [Global].insFrmReaderManager = New FrmReaderManager
+                [Global].insFrmReaderManager.MdiParent = Me
+                [Global].insFrmReaderManager.Show()
 
             Else
-                Glogal.insFrmReaderManager.Show()
-                Glogal.insFrmReaderManager.BringToFront()
+                [Global].insFrmReaderManager.Show()
+                [Global].insFrmReaderManager.BringToFront()
             End If
 
         Catch ex As Exception
@@ -100,13 +100,13 @@ Public Class FrmMain
     Private Sub mnuVwOrder_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
                 Handles mnuVwOrder.Click
         '打开详情页
-        If Glogal.insFrmViewOrder Is Nothing Then
-            Glogal.insFrmViewOrder = New RenriTia.Examples.POFE.Forms.FrmViewData(RenriTia.Examples.POFE.POFECommon.Common.DataType.SALESORDER)
-            Glogal.insFrmViewOrder.MdiParent = Me
-            Glogal.insFrmViewOrder.Show()
+        If [Global].insFrmViewOrder Is Nothing Then
+            [Global].insFrmViewOrder = New RenriTia.Examples.POFE.Forms.FrmViewData(RenriTia.Examples.POFE.POFECommon.Common.DataType.SALESORDER)
+            [Global].insFrmViewOrder.MdiParent = Me
+            [Global].insFrmViewOrder.Show()
         Else
-            Glogal.insFrmViewOrder.Show()
-            Glogal.insFrmViewOrder.BringToFront()
+            [Global].insFrmViewOrder.Show()
+            [Global].insFrmViewOrder.BringToFront()
         End If
     End Sub
 
@@ -130,7 +130,7 @@ Public Class FrmMain
             ' throw, and then the reader jobs below are never created.
             tmrFillQueue.Interval = RenriTia.Examples.POFE.POFECommon.Common.GetTimers("T0")
             '读卡程序开始 
-            Glogal.rJobs = New RenriTia.Examples.POFE.POFECommon.ReaderJobs
+            [Global].rJobs = New RenriTia.Examples.POFE.POFECommon.ReaderJobs
 
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -145,7 +145,7 @@ Public Class FrmMain
 
         ' The reader jobs are disposed before the window closes, and the wait cursor covers that
         ' call.
-        If Not Glogal.rJobs Is Nothing Then Glogal.rJobs.Dispose()
+        If Not [Global].rJobs Is Nothing Then [Global].rJobs.Dispose()
 
         Cursor.Current = Cursors.Default
     End Sub

@@ -127,12 +127,11 @@ Public Class FrmOrderManager
         Dim drgsl As Integer = 0
         Dim newrowOrder, newrowDrug, newrowBottle As DataRow
         Dim oldRowOrder, oldRowDrug, oldRowPatient, oldRowBottle As DataRow
-        Dim i As Integer
-        Dim flag As Integer
+        Dim matchedLines As Integer
         Dim lngMaxQty As Single
         Dim sglRem, sglMaxQty As Single
         Dim intNumOfBottle As Integer
-        Dim num As Integer
+        Dim bottleNo As Integer
         Dim vStatus As String
 
         ' B and C both show as Processing.
@@ -165,11 +164,11 @@ Public Class FrmOrderManager
             newrowOrder(3) = oldRowPatient("PhysicianName")
             newrowOrder(4) = oldRowPatient("InsuranceProvider")
             ds.Tables(0).Rows.Add(newrowOrder)
-            flag = 0
+            matchedLines = 0
             For Each oldRowDrug In dsOrder.Tables("OrderDetail").Rows
                 If oldRowDrug("OrderId") = oldRowOrder("OrderId") Then
                     If oldRowDrug("Status").ToString = status Then
-                        flag = flag + 1
+                        matchedLines = matchedLines + 1
                         drgsl = drgsl + 1
                         newrowDrug = ds.Tables(1).NewRow
                         newrowDrug(DRUGSL_FIELD) = drgsl
@@ -207,14 +206,14 @@ Public Class FrmOrderManager
                         ' to 0.
                         ds.Tables(1).Rows.Add(newrowDrug)
 
-                        For num = 1 To intNumOfBottle
+                        For bottleNo = 1 To intNumOfBottle
                             newrowBottle = ds.Tables(BOTTLETABLE_NAME).NewRow
                             newrowBottle(DRUGSL_FIELD) = newrowDrug(DRUGSL_FIELD)
-                            newrowBottle(BOTTLESLNO_FIELD) = num
+                            newrowBottle(BOTTLESLNO_FIELD) = bottleNo
                             newrowBottle(DRUGID_FIELD) = newrowDrug(DRUGID_FIELD)
                             ' Only the last bottle takes the remainder; when the quantity divides
                             ' evenly it is full like the rest.
-                            If num = intNumOfBottle Then
+                            If bottleNo = intNumOfBottle Then
                                 If sglRem <> 0 Then
                                     newrowBottle(QUANTITY_FIELD) = sglRem
                                 Else
@@ -230,7 +229,7 @@ Public Class FrmOrderManager
             Next
             ' Deleting a row that was only added removes it from the table, so Rows.Count counts
             ' only orders with matching lines.
-            If flag = 0 Then
+            If matchedLines = 0 Then
                 newrowOrder.Delete()
             End If
         Next
@@ -248,9 +247,9 @@ Public Class FrmOrderManager
         Dim lngMaxQty As Single
         Dim sglRem, sglMaxQty As Single
         Dim intNumOfBottle As Integer
-        Dim num As Integer
+        Dim bottleNo As Integer
         Dim vStatus(status.Length - 1) As String
-        Dim flag As Integer
+        Dim matchedLines As Integer
 
         For k = 0 To status.Length - 1
             Select Case status(k)
@@ -279,12 +278,12 @@ Public Class FrmOrderManager
             newrowOrder(3) = oldRowPatient("PhysicianName")
             newrowOrder(4) = oldRowPatient("InsuranceProvider")
             ds.Tables(0).Rows.Add(newrowOrder)
-            flag = 0
+            matchedLines = 0
             For Each oldRowDrug In dsOrder.Tables("OrderDetail").Rows
                 If oldRowDrug("OrderId") = oldRowOrder("OrderId") Then
                     For i = 0 To status.Length - 1
                         If oldRowDrug("Status").ToString = status(i) Then
-                            flag = flag + 1
+                            matchedLines = matchedLines + 1
                             drgsl = drgsl + 1
                             newrowDrug = ds.Tables(1).NewRow
                             newrowDrug(DRUGSL_FIELD) = drgsl
@@ -310,12 +309,12 @@ Public Class FrmOrderManager
                             End If
                             ds.Tables(1).Rows.Add(newrowDrug)
 
-                            For num = 1 To intNumOfBottle
+                            For bottleNo = 1 To intNumOfBottle
                                 newrowBottle = ds.Tables(BOTTLETABLE_NAME).NewRow
                                 newrowBottle(DRUGSL_FIELD) = newrowDrug(DRUGSL_FIELD)
-                                newrowBottle(BOTTLESLNO_FIELD) = num
+                                newrowBottle(BOTTLESLNO_FIELD) = bottleNo
                                 newrowBottle(DRUGID_FIELD) = newrowDrug(DRUGID_FIELD)
-                                If num = intNumOfBottle Then
+                                If bottleNo = intNumOfBottle Then
                                     If sglRem <> 0 Then
                                         newrowBottle(QUANTITY_FIELD) = sglRem
                                     Else
@@ -333,7 +332,7 @@ Public Class FrmOrderManager
                     Next
                 End If
             Next
-            If flag = 0 Then
+            If matchedLines = 0 Then
                 newrowOrder.Delete()
             End If
         Next

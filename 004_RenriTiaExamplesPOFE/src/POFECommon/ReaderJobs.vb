@@ -293,7 +293,7 @@ Namespace POFECommon
 						Dim writeResult As Hashtable = New RFIDReaderOperations().WriteToTag(readerId1, writeString, "0", "12", "3000", Nothing)
 						' Any "ErrorDescription" key in the result hash counts as failure. An
 						' empty result hash leaves isSuccess False.
-						Dim isSuccess As Object = False
+						Dim isSuccess As Boolean = False
 						Dim writeEnum As IDictionaryEnumerator = writeResult.GetEnumerator
 						Do While writeEnum.MoveNext
 							Dim writeEntry As DictionaryEntry = writeEnum.Current
@@ -305,7 +305,7 @@ Namespace POFECommon
 							End If
 						Loop
 
-						If CType(isSuccess, Boolean) Then
+						If isSuccess Then
 							RaiseEvent displayR1ReadItem(detId)
 							' The row is cleared only after a confirmed write, so only then does
 							' the next sensed tag dequeue a new row.
@@ -390,11 +390,11 @@ Namespace POFECommon
 									Dim dsRow As DataRow = dsReadOrder.Tables("ReadOrder").Rows.Find(Convert.ToInt64(detIdString))
 									If Not dsRow Is Nothing Then
 										Dim quantity As Single = Convert.ToSingle(dsRow("Quantity"))
-										Dim writeString As String = CreateWriteString(CType(detIdString, Long), CType(disp, String), "C", quantity)
+										Dim writeString As String = CreateWriteString(CType(detIdString, Long), disp, "C", quantity)
 
 										Dim writeResult As Hashtable = New RFIDReaderOperations().WriteToTag(readerId2, writeString, "0", "17", "3000", Nothing)
 
-										Dim isSuccess As Object = False
+										Dim isSuccess As Boolean = False
 										Dim writeEnum As IDictionaryEnumerator = writeResult.GetEnumerator
 										Do While writeEnum.MoveNext
 											Dim writeEntry As DictionaryEntry = writeEnum.Current
@@ -407,7 +407,7 @@ Namespace POFECommon
 											End If
 										Loop
 
-										If CType(isSuccess, Boolean) Then
+										If isSuccess Then
 											dsRow("Status") = "C"
 											' The database is updated only after the tag write
 											' succeeded. If the database update fails, the dataset
@@ -498,11 +498,11 @@ Namespace POFECommon
 									Dim dsRow As DataRow = dsReadOrder.Tables("ReadOrder").Rows.Find(Convert.ToInt64(detIdString))
 									If Not dsRow Is Nothing Then
 										Dim quantity As Single = Convert.ToSingle(dsRow("Quantity"))
-										Dim writeString As String = CreateWriteString(CType(detIdString, Long), CType(disp, String), "C", quantity)
+										Dim writeString As String = CreateWriteString(CType(detIdString, Long), disp, "C", quantity)
 
 										Dim writeResult As Hashtable = New RFIDReaderOperations().WriteToTag(readerId3, writeString, "0", "17", "3000", Nothing)
 
-										Dim isSuccess As Object = False
+										Dim isSuccess As Boolean = False
 										Dim writeEnum As IDictionaryEnumerator = writeResult.GetEnumerator
 										Do While writeEnum.MoveNext
 											Dim writeEntry As DictionaryEntry = writeEnum.Current
@@ -515,7 +515,7 @@ Namespace POFECommon
 											End If
 										Loop
 
-										If CType(isSuccess, Boolean) Then
+										If isSuccess Then
 											dsRow("Status") = "C"
 											If New OrderDA().ModifyOrderDetailStatus(detIdString, "C") Then
 												dsRow.AcceptChanges()
@@ -611,9 +611,9 @@ Namespace POFECommon
 								If qtyString = String.Empty Then
 									qtyString = -1
 								End If
-								Dim flag As Boolean = False
+								Dim statusChanged As Boolean = False
 								If status = "V" Then
-									flag = False
+									statusChanged = False
 								End If
 								If status = "C" Then
 									Dim originalQty As Single = Convert.ToSingle(dsRow("Quantity"))
@@ -622,7 +622,7 @@ Namespace POFECommon
 									' matches.
 									If originalQty = Convert.ToSingle(qtyString) Then
 										Dim newStatus As String = "V"
-										Dim writeString As String = CreateWriteString(CType(detIdString, Long), CType(disp, String), newStatus, originalQty)
+										Dim writeString As String = CreateWriteString(CType(detIdString, Long), disp, newStatus, originalQty)
 
 										Dim writeResult As Hashtable = New RFIDReaderOperations().WriteToTag(readerId4, writeString, "0", "17", "3000", Nothing)
 										Dim writeEnum As IDictionaryEnumerator = writeResult.GetEnumerator
@@ -630,10 +630,10 @@ Namespace POFECommon
 											Dim writeEntry As DictionaryEntry = writeEnum.Current
 											If Convert.ToString(writeEntry.Key) = "ErrorDescription" Then
 												readInfo &= (Convert.ToString(writeEntry.Value) + vbCrLf)
-												flag = False
+												statusChanged = False
 												Exit Do
 											Else
-												flag = True
+												statusChanged = True
 											End If
 
 										Loop
@@ -641,22 +641,22 @@ Namespace POFECommon
 
 									Else
 										Dim newStatus As String = "E"
-										Dim writeString As String = CreateWriteString(CType(detIdString, Long), CType(disp, String), newStatus, originalQty)
-										flag = True
+										Dim writeString As String = CreateWriteString(CType(detIdString, Long), disp, newStatus, originalQty)
+										statusChanged = True
 										dsRow("Status") = "E"
 									End If
 								Else
 									If status = "V" Then
-										flag = False
+										statusChanged = False
 									Else
-										flag = True
+										statusChanged = True
 										dsRow("Status") = "E"
 									End If
 								End If
 
-								' flag is True only when a new status must be saved. The status
+								' statusChanged is True only when a new status must be saved. The status
 								' event is raised only when the database update succeeds.
-								If flag Then
+								If statusChanged Then
 									If New OrderDA().ModifyOrderDetailStatus(detIdString, Convert.ToString(dsRow("Status"))) Then
 										dsRow.AcceptChanges()
 										changedStatus = True
@@ -730,16 +730,16 @@ Namespace POFECommon
 		''' </summary>
 		Private Shared Function StringWithSeparator(ByVal hexValues As String(), ByVal separator As String) As String
 			Dim i As Integer
-			Dim strValue As Object
+			Dim strValue As String
 			strValue = String.Empty
 			For i = 0 To hexValues.Length - 1
-				strValue = CType(strValue, Object) + CType(hexValues(i), Object)
+				strValue = strValue + hexValues(i)
 
 				If i < hexValues.Length - 1 Then
-					strValue = CType(strValue, Object) + CType(separator, Object)
+					strValue = strValue + separator
 				End If
 			Next i
-			Return CType(strValue, String)
+			Return strValue
 		End Function
 
 		''' <summary>

@@ -1,7 +1,7 @@
 Option Strict Off
 
 Imports RenriTia.Examples.POFE.POFECommon
-Module Glogal
+Module [Global]
     Public rJobs As ReaderJobs = Nothing
 
     Public blnSplash As Boolean
