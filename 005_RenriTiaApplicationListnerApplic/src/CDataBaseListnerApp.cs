@@ -14,7 +14,7 @@ namespace RenriTia.Application.ListnerApplication
 	/// 
 	public class CDataBaseListnerApp : CListnerAppBase
 	{
-        private string m_ConnecttionStr = null;
+        private string m_ConnectionStr = null;
         private SqlConnection m_SqlConnection = null;
 
         public CDataBaseListnerApp()
@@ -63,10 +63,10 @@ namespace RenriTia.Application.ListnerApplication
 
                 // Values are joined without escaping, so a semicolon inside any setting changes
                 // how the connection string is parsed.
-                m_ConnecttionStr = "database=" + sDBName + ";";
-                m_ConnecttionStr += "server=" + sServer + ";";
-                m_ConnecttionStr += "user id=" + sUserID + ";";
-                m_ConnecttionStr += "password=" + sPassword;
+                m_ConnectionStr = "database=" + sDBName + ";";
+                m_ConnectionStr += "server=" + sServer + ";";
+                m_ConnectionStr += "user id=" + sUserID + ";";
+                m_ConnectionStr += "password=" + sPassword;
             }
             catch (Exception ex)
             {
@@ -79,7 +79,7 @@ namespace RenriTia.Application.ListnerApplication
 
         private void InitConnection()
         {
-            m_SqlConnection = new SqlConnection(m_ConnecttionStr);
+            m_SqlConnection = new SqlConnection(m_ConnectionStr);
             m_SqlConnection.Open();
 
         }
@@ -96,7 +96,7 @@ namespace RenriTia.Application.ListnerApplication
             }
             catch(Exception ex)
             {
-                string sSafeConnStr = m_ConnecttionStr;
+                string sSafeConnStr = m_ConnectionStr;
                 if (sSafeConnStr != null && sSafeConnStr.LastIndexOf("password=") >= 0)
                     sSafeConnStr = sSafeConnStr.Substring(0, sSafeConnStr.LastIndexOf("password=")) + "password=*****";
 
@@ -310,7 +310,7 @@ namespace RenriTia.Application.ListnerApplication
                 // Each row is inserted and committed in its own transaction on the shared
                 // connection.
                 sqCommand.Transaction = m_SqlConnection.BeginTransaction();
-                int rowsAffected = sqCommand.ExecuteNonQuery();
+                sqCommand.ExecuteNonQuery();
                 sqCommand.Transaction.Commit();
 
                 // Set only after Commit returns, so the finally block rolls back exactly when the
@@ -358,7 +358,6 @@ namespace RenriTia.Application.ListnerApplication
         [STAThread]
 		static void Main(string[] args)
 		{
-            string str = string.Empty;
             try
             {
                 Console.Write("\n\nStarting  DataBaseListner object.....");
@@ -373,7 +372,7 @@ namespace RenriTia.Application.ListnerApplication
                 Console.WriteLine("STARTED.");
 
                 Console.WriteLine("\n\nPress enter to Stop.");
-                str = Console.ReadLine();
+                Console.ReadLine();
 
                 Console.Write("Stopping....");
 
@@ -388,7 +387,7 @@ namespace RenriTia.Application.ListnerApplication
             // Reached on both success and failure, so the window stays open until Enter is
             // pressed.
             Console.WriteLine("\n\nPress enter to Terminate.");
-            str = Console.ReadLine();
+            Console.ReadLine();
 		}
 	}
 }

@@ -10,7 +10,7 @@ using Xunit;
 namespace DataBaseListnerApp.Tests
 {
 	/// <summary>
-	/// 005's job: the tags of a filter's events stored in the database, through CDataBaseListnerApp
+	/// The tags of a filter's events stored in the database, through CDataBaseListnerApp
 	/// over CListnerAppBase, against the RFID and SQL Server stand-ins.
 	/// </summary>
 	public class CDataBaseListnerAppTests : IDisposable
