@@ -23,10 +23,9 @@ namespace DbMonClass
 		public unsafe TraceMonitorEventArgs(int processId, sbyte* message)
 		{
 			_processId=processId;
-			IntPtr ptr=(IntPtr)message;
 			// Copies the text into a managed string, so the args stay valid after the buffer is
 			// reused.
-			_message=Marshal.PtrToStringAnsi(ptr);
+			_message=Marshal.PtrToStringAnsi((IntPtr)message);
 		}
 	}
 
@@ -74,17 +73,17 @@ namespace DbMonClass
 			IntPtr bufferName=Marshal.StringToHGlobalAnsi("DBWIN_BUFFER");
 			try
 			{
-				if (Module.InitializeSecurityDescriptor(sd, 1)==0 || Module.SetSecurityDescriptorDacl(sd, 1, IntPtr.Zero, 0)==0)
-					throw new ApplicationException("The debug monitor's security descriptor failed: error "+Module.GetLastError());
+				if (NativeMethods.InitializeSecurityDescriptor(sd, 1)==0 || NativeMethods.SetSecurityDescriptorDacl(sd, 1, IntPtr.Zero, 0)==0)
+					throw new ApplicationException("The debug monitor's security descriptor failed: error "+NativeMethods.GetLastError());
 				SecurityAttributes attributes=new SecurityAttributes();
 				attributes.nLength=Marshal.SizeOf(typeof(SecurityAttributes));
 				attributes.lpSecurityDescriptor=sd;
 				Marshal.StructureToPtr(attributes, sa, false);
 
-				_bufferReady=Open(Module.CreateEventA(sa, 0, 0, readyName), "DBWIN_BUFFER_READY");
-				_dataReady=Open(Module.CreateEventA(sa, 0, 0, dataName), "DBWIN_DATA_READY");
-				_mapping=Open(Module.CreateFileMappingA(new IntPtr(-1), sa, PAGE_READWRITE, 0, BUFFER_SIZE, bufferName), "DBWIN_BUFFER");
-				_view=Open(Module.MapViewOfFile(_mapping, FILE_MAP_READ, 0, 0, 0), "the view of DBWIN_BUFFER");
+				_bufferReady=Open(NativeMethods.CreateEventA(sa, 0, 0, readyName), "DBWIN_BUFFER_READY");
+				_dataReady=Open(NativeMethods.CreateEventA(sa, 0, 0, dataName), "DBWIN_DATA_READY");
+				_mapping=Open(NativeMethods.CreateFileMappingA(new IntPtr(-1), sa, PAGE_READWRITE, 0, BUFFER_SIZE, bufferName), "DBWIN_BUFFER");
+				_view=Open(NativeMethods.MapViewOfFile(_mapping, FILE_MAP_READ, 0, 0, 0), "the view of DBWIN_BUFFER");
 			}
 			catch
 			{
@@ -108,7 +107,7 @@ namespace DbMonClass
 		private static IntPtr Open(IntPtr handle, string name)
 		{
 			if (handle==IntPtr.Zero)
-				throw new ApplicationException("Cannot open "+name+": error "+Module.GetLastError());
+				throw new ApplicationException("Cannot open "+name+": error "+NativeMethods.GetLastError());
 			return handle;
 		}
 
@@ -117,18 +116,18 @@ namespace DbMonClass
 		{
 			try
 			{
-				Module.SetThreadPriority(Module.GetCurrentThread(), THREAD_PRIORITY_TIME_CRITICAL);
-				Module.SetEvent(_bufferReady);
+				NativeMethods.SetThreadPriority(NativeMethods.GetCurrentThread(), THREAD_PRIORITY_TIME_CRITICAL);
+				NativeMethods.SetEvent(_bufferReady);
 				while (_active)
 				{
 					// Waits in short steps, so that setting _active false ends the thread.
-					if (Module.WaitForSingleObject(_dataReady, 100)!=WAIT_OBJECT_0)
+					if (NativeMethods.WaitForSingleObject(_dataReady, 100)!=WAIT_OBJECT_0)
 						continue;
 					int* processId=(int*)_view.ToPointer();
 					TraceMonitorEventHandler handler=TraceMonitorMessage;
 					if (handler!=null)
 						handler(this, new TraceMonitorEventArgs(*processId, (sbyte*)(processId+1)));
-					Module.SetEvent(_bufferReady);
+					NativeMethods.SetEvent(_bufferReady);
 				}
 			}
 			finally
@@ -140,10 +139,10 @@ namespace DbMonClass
 		private void Close()
 		{
 			if (_view!=IntPtr.Zero)
-				Module.UnmapViewOfFile(_view);
+				NativeMethods.UnmapViewOfFile(_view);
 			foreach (IntPtr handle in new IntPtr[] {_mapping, _dataReady, _bufferReady})
 				if (handle!=IntPtr.Zero)
-					Module.CloseHandle(handle);
+					NativeMethods.CloseHandle(handle);
 			_view=_mapping=_dataReady=_bufferReady=IntPtr.Zero;
 		}
 	}
