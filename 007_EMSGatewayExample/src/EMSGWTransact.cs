@@ -94,7 +94,7 @@ namespace EMSGatewayExample
             }
             else
             {
-                bool validLogin = false;
+                bool validSelection = false;
 
                 do
                 {
@@ -125,13 +125,13 @@ namespace EMSGatewayExample
                     selectedReaderId = "";
 
                     int _selectedReaderIndex = 0;
-                    if (validLogin = GetIntInput(out _selectedReaderIndex, 1, readers.Length + 1))
+                    if (validSelection = GetIntInput(out _selectedReaderIndex, 1, readers.Length + 1))
                     {
                         if (_selectedReaderIndex <= readers.Length)
                             selectedReaderId = readers[_selectedReaderIndex - 1];
                     }
                 }
-                while (validLogin == false);
+                while (validSelection == false);
             }
             if (selectedReaderId.Equals(string.Empty))
                 return false;
