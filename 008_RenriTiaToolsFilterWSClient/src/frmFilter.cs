@@ -424,8 +424,7 @@ namespace RenriTia.Tools.FilterWSClient{
         {
             try
             {
-                String[] clientLst = _objFiltrService.GetAttachedReaders(_filterID);
-                return clientLst;
+                return _objFiltrService.GetAttachedReaders(_filterID);
             }
             catch( Exception ex )
             {
@@ -440,8 +439,7 @@ namespace RenriTia.Tools.FilterWSClient{
         {
             try
             {
-                RenriTia.Tools.FilterWSClient.WSFilter.GetFilterInfoOutputParameter psFltrInfo = _objFiltrService.GetFilterInfo( _filterID );
-                return psFltrInfo;
+                return _objFiltrService.GetFilterInfo( _filterID );
             }
             catch( Exception ex )
             {

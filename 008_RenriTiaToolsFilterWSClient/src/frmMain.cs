@@ -264,7 +264,7 @@ namespace RenriTia.Tools.FilterWSClient
         {
             try
             {
-                string strStatus = _objFiltrService.StopFilter(clientID);
+                _objFiltrService.StopFilter(clientID);
             }
             catch (Exception ex)
             {
@@ -282,8 +282,7 @@ namespace RenriTia.Tools.FilterWSClient
         /// </summary>
         private string InTreeSelectedNodeText()
         {
-			string str_Return=utFiterTree.SelectedNodes[0].Text;
-			return str_Return;
+			return utFiterTree.SelectedNodes[0].Text;
 		}
 
         /// <summary>
@@ -294,7 +293,6 @@ namespace RenriTia.Tools.FilterWSClient
         {
 			try
 			{
-                bool chk = utFiterTree.Nodes["FiltersRoot"].Nodes.Contains(ParentNdsFilterID);
 				utFiterTree.Nodes["FiltersRoot"].Nodes[ParentNdsFilterID].Nodes.Add(clientID,clientID);
                 utFiterTree.Refresh();
                 utFiterTree.ExpandAll();
@@ -310,7 +308,6 @@ namespace RenriTia.Tools.FilterWSClient
         {
 			try
 			{
-                bool chk = utFiterTree.Nodes["FiltersRoot"].Nodes.Contains(ParentNdsFilterID);
 				// Removes the first child of the filter node, not the node keyed by clientID. This
 				// matches only while a filter has one client node.
 				utFiterTree.Nodes["FiltersRoot"].Nodes[ParentNdsFilterID].Nodes.RemoveAt(0);
