@@ -322,7 +322,6 @@ namespace RenriTia.Application.ListnerApplication
 				if(args != null)
 				{
 					RFIDFilterEventArgs evt = (RFIDFilterEventArgs) args;
-					string randomEventID = evt.EventId;
 
 					Hashtable myHash = evt.ParamHash;
 
@@ -378,9 +377,9 @@ namespace RenriTia.Application.ListnerApplication
 										tagWrapper.timeStamp = DateTime.Now.ToString();
 										tagWrapper.readerId = uidObject.ReaderId;
 										tagWrapper.readerName = uidObject.ReaderName;
-										string[] t1 = uidObject.GetType().ToString().Split(new char[] {'.'});
+										string[] typeNameParts = uidObject.GetType().ToString().Split(new char[] {'.'});
 
-										tagWrapper.tagName = t1[t1.Length-1];
+										tagWrapper.tagName = typeNameParts[typeNameParts.Length-1];
 
 										m_Queue.AddTag(tagWrapper);
 									}
@@ -434,11 +433,8 @@ namespace RenriTia.Application.ListnerApplication
 		{
 			if(evt != null)
 			{
-				string connID = evt.connectionID;
-				string evtID = evt.dataLossEventId;
-				TAGWrapper wsTagOver2Write = evt.tagOverWritten;
 				TAGWrapper[] tags = new TAGWrapper[1];
-				tags[0] = wsTagOver2Write;
+				tags[0] = evt.tagOverWritten;
 					
 				string output = ParseWsTag(tags);
 

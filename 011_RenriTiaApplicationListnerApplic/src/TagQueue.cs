@@ -56,8 +56,7 @@ namespace RenriTia.Application.ListnerApplication
 
 			if (log.IsDebugEnabled)
 			{
-				string msg = string.Format("Buffer created size = {0}",this.capacity);
-				log.Debug(msg);
+				log.Debug(string.Format("Buffer created size = {0}",this.capacity));
 			}
 		}
 		
@@ -167,7 +166,7 @@ namespace RenriTia.Application.ListnerApplication
 					ConnectionInfo clientConnectionInfo = (ConnectionInfo)CIHash[conID];
 					if (clientConnectionInfo.isOverWritten)
 					{
-						TAGWrapper overWrittenTag = (TAGWrapper)tagArray[writeIndex];
+						TAGWrapper overWrittenTag = tagArray[writeIndex];
 						string dataLossEventID = CreateDataLossEventId(); 
 						DataLossEventArgs e = new DataLossEventArgs(clientConnectionInfo.connectionID,overWrittenTag,dataLossEventID);
 					
@@ -320,8 +319,7 @@ namespace RenriTia.Application.ListnerApplication
 
 			DateTime currTime = System.DateTime.Now;
 			
-			string id = string.Format("DataLossEvent{0:d5}-{1}",index,currTime.Ticks);
-			return id;
+			return string.Format("DataLossEvent{0:d5}-{1}",index,currTime.Ticks);
 		}
 		
 	}
