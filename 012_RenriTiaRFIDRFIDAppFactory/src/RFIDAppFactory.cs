@@ -325,9 +325,8 @@ namespace RenriTia.RFID.RFIDAppFactory
 							 objAppInfo.Description + "," +
 							 objAppInfo.Category + ",";
 
-				// Only State equal to 2 yields ASData; every other value, including 0 and negative
-				// values, yields NotASData.
-				if(objAppInfo.State == 2)
+				// Only a started application yields ASData; every other state yields NotASData.
+				if(objAppInfo.State == (int)KTElementStates.Started)
 				{
 					strAppInfo += "ASData,";
 				}
