@@ -150,24 +150,24 @@ namespace RFIDFilterExample
 
 					if (htParams != null)
 					{
-						object k, v, ek, ev;
-						k = v = ek = ev = null;
+						object echoKey, statusKey, errorCodeKey, errorDescriptionKey;
+						echoKey = statusKey = errorCodeKey = errorDescriptionKey = null;
 						foreach (DictionaryEntry  param in htParams)
 						{
 							string key = param.Key.ToString ();
 							switch (key)
 							{
 								case "CommandEcho":
-									k = param.Key;
+									echoKey = param.Key;
 									break;
 								case "ExecuteStatus":
-									v = param.Key;
+									statusKey = param.Key;
 									break;
 								case "ErrorCode" :
-									ek = param.Key;
+									errorCodeKey = param.Key;
 									break;
 								case "ErrorDescription":
-									ev = param.Key;
+									errorDescriptionKey = param.Key;
 									break;
 								default :
 									break;
@@ -178,26 +178,26 @@ namespace RFIDFilterExample
 							msg = filter.DisplayCmdParameters (filterArgs.ReaderId, "Command sent : ", htParams);
 						else if (filterArgs.Action == PacketAction.Response)
 						{
-							if (k != null)
+							if (echoKey != null)
 								msg = filter.DisplayCmdParameters (filterArgs.ReaderId, "Response received : ", htParams);
-							else if (v != null)
+							else if (statusKey != null)
 							{
-								ExecuteStatus execStatus = (ExecuteStatus)htParams [v];
+								ExecuteStatus execStatus = (ExecuteStatus)htParams [statusKey];
 								msg = execStatus.ToString ();
                   
 								msg += "\r\n";
 
-								if (ek != null)
+								if (errorCodeKey != null)
 								{
-									EMSCommandErrors	cmderror  = (EMSCommandErrors)htParams[ ek ];
+									EMSCommandErrors	cmderror  = (EMSCommandErrors)htParams[ errorCodeKey ];
 
 									msg += ("Error Code : " + cmderror);
 									msg  += "\r\n";
 								}
 
-								if (ev != null)
+								if (errorDescriptionKey != null)
 								{
-									string	  errstr  = (string)htParams[ ev ];
+									string	  errstr  = (string)htParams[ errorDescriptionKey ];
 						
 									msg	+= ("Error Description : " + errstr);
 									msg  += "\r\n";
@@ -273,7 +273,7 @@ namespace RFIDFilterExample
 				serverProvider.TypeFilterLevel = System.Runtime.Serialization.Formatters.TypeFilterLevel.Full;
 				
 				IDictionary props = new Hashtable ();
-				props ["port"]	=	Convert.ToInt32(hostport);
+				props ["port"]	=	hostport;
 				props ["typeFilterLevel"] = System.Runtime.Serialization.Formatters.TypeFilterLevel.Full;
 				props ["name"]	=	 hostPortName;
 
@@ -405,7 +405,7 @@ namespace RFIDFilterExample
 
 				filterEventHandler	= null;
 
-				return true;;
+				return true;
 			}
 			else
 				return false;

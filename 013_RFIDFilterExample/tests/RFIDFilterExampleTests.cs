@@ -6,7 +6,7 @@ using Xunit;
 
 namespace RFIDFilterExample.Tests
 {
-	/// <summary>013's job, run as a user runs it, against the RFID server stand-in.</summary>
+	/// <summary>The filter example, run as a user runs it, against the RFID server stand-in.</summary>
 	public class RFIDFilterExampleTests
 	{
 		private const string Part = "013_RFIDFilterExample";
