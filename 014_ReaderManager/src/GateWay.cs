@@ -216,7 +216,7 @@ namespace ReaderManager
             // node that shifts into slot i is checked too.
             for (int i = 0; i < GlobalParam.nodeArray.Count; i++)
             {
-                thisNode = (ReaderNode)GlobalParam.nodeArray[i];
+                thisNode = GlobalParam.nodeArray[i];
                 // Nodes are matched by reference to this gateway's reader object.
                 if (thisNode.Parent == this.mGateWay)
                 {

@@ -329,9 +329,9 @@ namespace ReaderManager
 		/// </summary>
 		private void HandleKeyPress(object sender, KeyPressEventArgs e)
 		{
-			if (e.KeyChar.Equals(Convert.ToChar(13)))
+			if (e.KeyChar.Equals((char)Keys.Enter))
 				this.butOK_Click(sender, null);
-			else if (e.KeyChar.Equals(Convert.ToChar(27)))
+			else if (e.KeyChar.Equals((char)Keys.Escape))
 				this.butCancel_Click(sender, null);
 		}
 	}

@@ -343,7 +343,7 @@ namespace ReaderManager
 		{
 			Point pt = new Point();
 			// Only a right-button release opens the popup, at the mouse position within the tree.
-			if(e.Button.ToString() == "Right")
+			if(e.Button == MouseButtons.Right)
 			{
 				pt.X = e.X;
 				pt.Y = e.Y;
@@ -357,7 +357,7 @@ namespace ReaderManager
 
 		private void mnuAddReader_Click(object sender, System.EventArgs e)
 		{
-			AddRedaerFromParam();
+			AddReaderFromParam();
 		}
 
 		private void mnuAddGateway_Click(object sender, System.EventArgs e)
@@ -501,7 +501,7 @@ namespace ReaderManager
 
 		private void mnuEMS485_Click(object sender, System.EventArgs e)
 		{
-			AddRedaerFromParam();
+			AddReaderFromParam();
 		}
 
 		private void frmMain_Closed(object sender, System.EventArgs e)
@@ -708,7 +708,7 @@ namespace ReaderManager
 			GlobalParam.gwArray.RemoveAll();
 		}
 
-		private void BuidTreeView()
+		private void BuildTreeView()
 		{
 			try
 			{
@@ -761,7 +761,7 @@ namespace ReaderManager
 							for(Int32 j=0;j<GlobalParam.gwArray.Count;j++)
 							{
 								GateWay g;
-								g = (GateWay)GlobalParam.gwArray[j];
+								g = GlobalParam.gwArray[j];
 								// MuxReaderId in the node's config names the owning gateway; the
 								// comparison ignores case, matching AddtoTree.
 								if(g.ReaderID.ToUpper() == myNode.InnerXml.ToUpper())
@@ -806,7 +806,7 @@ namespace ReaderManager
 				return;
 			stbStatus.Panels[0].Text="Adding Readers and Building Tree...";
 			Cursor.Current = Cursors.WaitCursor;
-			BuidTreeView();
+			BuildTreeView();
 			Cursor.Current = Cursors.Default;
 			// The success message is shown whenever the tree has any node, even if some readers
 			// failed with their own messages.
@@ -815,7 +815,7 @@ namespace ReaderManager
 			stbStatus.Panels[0].Text="";
 		}
 
-		private void AddRedaerFromParam()
+		private void AddReaderFromParam()
 		{
 			if(!CreateLocalReaderFactory())
 				return;
@@ -855,7 +855,7 @@ namespace ReaderManager
 			// the number.
 			iReader = iReader + 1;
 			// IDs are zero-padded to five digits, e.g. iReader 7 gives "READER00007", the format
-			// BuidTreeView parses back.
+			// BuildTreeView parses back.
 			String strThisReader = "READER" + iReader.ToString("00000");
 			frmNodeParam frmParam = new frmNodeParam();
 			// A selected child node is a 485 reader, so its parent's Tag holds the gateway ID.
@@ -880,7 +880,7 @@ namespace ReaderManager
 				for(Int32 i=0;i<GlobalParam.gwArray.Count;i++)
 				{
 					GateWay g;
-					g = (GateWay)GlobalParam.gwArray[i];
+					g = GlobalParam.gwArray[i];
 					if(g.ReaderID == strMuxReader)
 					{	
 						ReaderNode r = GlobalParam.nodeArray.AddNewNode();
@@ -969,15 +969,15 @@ namespace ReaderManager
 
 		private void mnuAddComReader_Click(object sender, System.EventArgs e)
 		{
-			Add232ReadeFromParam();
+			Add232ReaderFromParam();
 		}
 
 		private void mnuEMS232_Click(object sender, System.EventArgs e)
 		{			
-			Add232ReadeFromParam();
+			Add232ReaderFromParam();
 		}
 
-		private void Add232ReadeFromParam()
+		private void Add232ReaderFromParam()
 		{
 			if(!CreateLocalReaderFactory())
 				return;
@@ -1030,7 +1030,7 @@ namespace ReaderManager
 			if(!CreateLocalReaderFactory())
 				return;
 			Cursor.Current = Cursors.WaitCursor;
-			BuidTreeView();
+			BuildTreeView();
 			Cursor.Current = Cursors.Default;
 		}
 
@@ -1094,7 +1094,7 @@ namespace ReaderManager
 		}
 
 
-		private void AllSamSysReaderFromParam()
+		private void AddSamSysReaderFromParam()
 		{
 			if(!CreateLocalReaderFactory())
 				return;
@@ -1151,7 +1151,7 @@ namespace ReaderManager
 		
 		private void mnuSAMSys_Click(object sender, System.EventArgs e)
 		{			
-			AllSamSysReaderFromParam();
+			AddSamSysReaderFromParam();
 		}
 
 		private void mnuShowDetail_Click(object sender, System.EventArgs e)

@@ -284,9 +284,9 @@ namespace ReaderManager
 		{
 			// Enter (13) acts as OK and Escape (27) as Cancel from any field wired to this
 			// handler; the handlers are called with null event args.
-			if (e.KeyChar.Equals(Convert.ToChar(13)))
+			if (e.KeyChar.Equals((char)Keys.Enter))
 				butOK_Click(sender, null);
-			else if (e.KeyChar.Equals(Convert.ToChar(27)))
+			else if (e.KeyChar.Equals((char)Keys.Escape))
 				butCancel_Click(sender,null);
 		}
 

@@ -378,9 +378,9 @@ namespace ReaderManager
         {
             // 13 is Enter and 27 is Escape; these keys run OK and Cancel from any control that
             // uses this handler, with a null EventArgs.
-            if (e.KeyChar.Equals(Convert.ToChar(13)))
+            if (e.KeyChar.Equals((char)Keys.Enter))
                 this.butOK_Click(sender, null);
-            else if (e.KeyChar.Equals(Convert.ToChar(27)))
+            else if (e.KeyChar.Equals((char)Keys.Escape))
                 this.butCancel_Click(sender, null);
         }
 
