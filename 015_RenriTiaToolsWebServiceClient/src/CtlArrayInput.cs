@@ -81,14 +81,14 @@ namespace RenriTia.Tools.WebServiceClient
 				// applied to the grid.
 				dataGridInput.DataSource = m_dsobjectArray.Tables["objectArray"];
                 
-				DataGridTableStyle MyGridTableStyle1 = new DataGridTableStyle();
-				MyGridTableStyle1.AllowSorting = false;
-				MyGridTableStyle1.MappingName = "objectArray";
-				MyGridTableStyle1.RowHeaderWidth = 10;
+				DataGridTableStyle tableStyle = new DataGridTableStyle();
+				tableStyle.AllowSorting = false;
+				tableStyle.MappingName = "objectArray";
+				tableStyle.RowHeaderWidth = 10;
 
-				dataGridInput.TableStyles.Add(MyGridTableStyle1);
+				dataGridInput.TableStyles.Add(tableStyle);
 
-				GridColumnStylesCollection columns = MyGridTableStyle1.GridColumnStyles;
+				GridColumnStylesCollection columns = tableStyle.GridColumnStyles;
 
 				// Column styles are generated from the bound table once the style is added, so
 				// this index only exists after TableStyles.Add.
@@ -106,7 +106,7 @@ namespace RenriTia.Tools.WebServiceClient
 			try
 			{
 				// set column type
-				Type columnType = Type.GetType("System.Byte");
+				Type columnType = typeof(byte);
 
 				if (m_dsobjectArray == null)
 					m_dsobjectArray = new DataSet("dsLocal");
