@@ -96,10 +96,10 @@ Partial Public Class ViewData
             lblNoRec.Visible = False
             lblNoRec.Text = String.Empty
             'get the Length of an array
-            Dim len As Object = ds.Tables(0).Rows(0).ItemArray.Length
+            Dim len As Integer = ds.Tables(0).Rows(0).ItemArray.Length
             ' With ten columns, len is 10 and this makes tboxCol(0) to tboxCol(9). len is an
             ' Object, so the subtraction is late-bound and CInt converts it back.
-            ReDim tboxCol(CInt(len - 1))
+            ReDim tboxCol(len - 1)
             Dim count As Integer
             For count = 0 To tboxCol.Length - 1
                 tboxCol(count) = New DataGridTextBoxColumn
@@ -205,8 +205,8 @@ Partial Public Class ViewData
             lblNoRec.Visible = False
             lblNoRec.Text = String.Empty
             'get the Length of an array
-            Dim len As Object = ds.Tables(0).Rows(0).ItemArray.Length
-            ReDim tboxCol(CInt(len - 1))
+            Dim len As Integer = ds.Tables(0).Rows(0).ItemArray.Length
+            ReDim tboxCol(len - 1)
             Dim count As Integer
             For count = 0 To tboxCol.Length - 1
                 tboxCol(count) = New DataGridTextBoxColumn
@@ -309,8 +309,8 @@ Partial Public Class ViewData
             lblNoRec.Visible = False
             lblNoRec.Text = String.Empty
             'get the Length of an array
-            Dim len As Object = ds.Tables(0).Rows(0).ItemArray.Length
-            ReDim tboxCol(CInt(len - 1))
+            Dim len As Integer = ds.Tables(0).Rows(0).ItemArray.Length
+            ReDim tboxCol(len - 1)
             Dim count As Integer
             For count = 0 To tboxCol.Length - 1
                 tboxCol(count) = New DataGridTextBoxColumn
@@ -403,8 +403,8 @@ Partial Public Class ViewData
             lblNoRec.Visible = False
             lblNoRec.Text = String.Empty
             'get the Length of an array
-            Dim len As Object = ds.Tables(0).Rows(0).ItemArray.Length
-            ReDim tboxCol(CInt(len - 1))
+            Dim len As Integer = ds.Tables(0).Rows(0).ItemArray.Length
+            ReDim tboxCol(len - 1)
             Dim count As Integer
             For count = 0 To tboxCol.Length - 1
                 tboxCol(count) = New DataGridTextBoxColumn
@@ -485,8 +485,8 @@ Partial Public Class ViewData
             lblNoRec.Visible = False
             lblNoRec.Text = String.Empty
             'get the Length of an array
-            Dim len As Object = ds.Tables(0).Rows(0).ItemArray.Length
-            ReDim tboxCol(CInt(len - 1))
+            Dim len As Integer = ds.Tables(0).Rows(0).ItemArray.Length
+            ReDim tboxCol(len - 1)
             Dim count As Integer
             For count = 0 To tboxCol.Length - 1
                 tboxCol(count) = New DataGridTextBoxColumn

@@ -112,7 +112,7 @@ Namespace Forms
                     ' Read data arrives as one decimal string per byte, so it is parsed in base 10
                     ' here.
                     bytesRead = ConvertStringArrayToByteArray(recvData)
-                    Dim objSSCCComponents As Object
+                    Dim objSSCCComponents As String
                     objSSCCComponents = DecodeSSCC(bytesRead)
                     ' Both sides are turned into the same concatenated-decimal form before
                     ' comparing, e.g. {48, 20} becomes "4820".
@@ -187,7 +187,7 @@ Namespace Forms
         ''' string.
         ''' </summary>
         Private Function StringWithSeparator(ByVal hexValues As String(), ByVal separator As String) As String
-            Dim tempString As Object
+            Dim tempString As String
             Dim value As Integer
             tempString = String.Empty
             For value = 0 To hexValues.Length - 1
@@ -286,7 +286,7 @@ Namespace Forms
         ''' </summary>
         Private Function WriteToTag(ByVal hexStringWithSep As String) As Boolean
             Dim sReaderVendor As String
-            Dim errStr As Object
+            Dim errStr As String
             Try
                 sReaderVendor = GetCurrentReader(RFIDReaderID).Vendor.ToUpper()
                 Select Case sReaderVendor
@@ -310,7 +310,7 @@ Namespace Forms
         ''' </summary>
         Private Function ReadFromTag() As String()
             Dim sReaderVendor As String
-            Dim errStr As Object
+            Dim errStr As String
             Try
                 sReaderVendor = GetCurrentReader(RFIDReaderID).Vendor.ToUpper()
 
