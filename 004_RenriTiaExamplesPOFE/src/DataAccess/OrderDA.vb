@@ -361,7 +361,7 @@ Namespace DataAccess
                     cmdText = cmdText + "Parameter " + i.ToString + " = " + Convert.ToString(parms(0).Value) + vbCrLf
 
                 Next
-                Dim NumOfRowsEffected As Object
+                Dim NumOfRowsEffected As Integer
                 NumOfRowsEffected = cmd.ExecuteNonQuery()
 
                 cmd.Dispose()
@@ -388,7 +388,7 @@ Namespace DataAccess
             parms = New SqlParameter(STATUS_PARAM, SqlDbType.VarChar, STATUS_LEN)
             parms.Value = status
             DataAccessHelper.PrepareCommand(sqlConn, cmd, SQLHelper.SQLModifyAllOrderDetailStatus, parms)
-            Dim NumOfRowsEffected As Object
+            Dim NumOfRowsEffected As Integer
             NumOfRowsEffected = cmd.ExecuteNonQuery()
             cmd.Dispose()
             sqlConn.Dispose()

@@ -406,7 +406,7 @@ Public Class FrmOrderUpdate
     Private Sub txtNoOfDrugs_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtNoOfDrugs.TextChanged
         ' on each textchange check if valid value exists if so validate
         ' then the other fields are enabled.
-        Dim noOfSelections As Object
+        Dim noOfSelections As Integer
         Try
             If txtNoOfDrugs.Text.Trim <> String.Empty Then
                 'Get the no. of drugs to be ordered 

@@ -25,7 +25,7 @@ Namespace POFECommon
             Try
                 ' The payload is padded with "0x00" tokens to totalLen bytes. With startAddr 2,
                 ' writeLen 3 and totalLen 18, there are 2 leading and 13 trailing zero tokens.
-                Dim composedBytes As Object = CreateByteString(Convert.ToInt32(startAddr), Convert.ToInt32(writeLen), hexStringWithSep, 18) ''hexStringWithSep is actually payload
+                Dim composedBytes As String = CreateByteString(Convert.ToInt32(startAddr), Convert.ToInt32(writeLen), hexStringWithSep, 18) ''hexStringWithSep is actually payload
                 Dim currentReader As RenriTia.RFID.IRFIDReader = RFIDReaderOperations.GetCurrentReader(readerId)
                 Dim readerCmdId As Integer = GetReaderCommand(currentReader, Common.ReaderCommandMode.Write)
                 Dim parameters As ArrayList = GetCommandParameters(currentReader, readerCmdId)
@@ -48,7 +48,6 @@ Namespace POFECommon
                 Return myHashTable
 
             Catch ex As Exception
-                Dim FailMsg As Object = "Write Operation Failed" & vbCrLf & ex.Message
                 Return myHashTable
             End Try
 
@@ -70,7 +69,6 @@ Namespace POFECommon
                 Return myHashTable
 
             Catch ex As Exception
-                Dim FailMsg As Object = "Write Operation Failed" & vbCrLf & ex.Message
                 Return myHashTable
             End Try
         End Function
@@ -97,7 +95,6 @@ Namespace POFECommon
                 outputString = GetParamOutput(myHashTable)
                 Return myHashTable
             Catch ex As Exception
-                Dim FailMsg As Object = "Write Operation Failed" & vbCrLf & ex.Message
                 Return myHashTable
             End Try
 
