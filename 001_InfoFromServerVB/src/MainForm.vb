@@ -459,9 +459,9 @@ Public Class MainForm
                             Loop While lSepertorIndex > 0
 
                             ' The WRITEDATA byte count must equal the integer already stored under
-                            ' NUMBER_OF_BYTES_TO_WRITE, so that parameter has to come earlier in ParameterInfo. If
-                            ' it has not been stored yet, the lookup yields Nothing, which is read
-                            ' as 0.
+                            ' NUMBER_OF_BYTES_TO_WRITE, so that parameter has to come earlier in
+                            ' ParameterInfo. If it has not been stored yet, the lookup yields
+                            ' Nothing, which is read as 0.
                             If lCmdParamInfoEle.ParamName.ToUpper() = "WRITEDATA" Then
                                 Dim lCountParam As Integer = lCommandParameters(RFIDInParamOpCode.NUMBER_OF_BYTES_TO_WRITE)
                                 If lByteList.Count <> lCountParam Then
